@@ -9,7 +9,6 @@ Imports System.Data.Sql
 Imports System.Data.SqlClient
 Imports System.Configuration
 Imports System.Security.Cryptography
-Imports System.String
 Imports System.IO
 Imports Datalayer.SQLServer
 Imports BriveZa.BriveZa

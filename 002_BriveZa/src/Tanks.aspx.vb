@@ -277,11 +277,11 @@ Public Class Tanks
         If bttnCompanyTankAction.Text = "Update" Then
             'UPDATE
             Dim OleDBTable As New DataTable
-            OleDBTable = SQLServer.ExecuteDataTable(GetDBSettings(), "UPDATE Tanks SET Tank_Reference='" & TankReference & "',Tank_Name='" & TankName & "',Client_ID=" & CInt(ddClients.SelectedItem.Value) & ",Site_ID=" & SiteID & ",Tank_ModifiedDate='" & Date.Now.ToString(Configuration.ConfigurationManager.AppSettings("DateTimeFormat")) & "',Tank_ModifiedBy=" & Session("User_ID") & ",Tank_Notes='" & TankNotes & "' WHERE Tank_ID=" & Session("Tank") & "")
+            OleDBTable = SQLServer.ExecuteDataTable(GetDBSettings(), "UPDATE Tanks SET Tank_Reference='" & TankReference & "',Tank_Name='" & TankName & "',Client_ID=" & CInt(ddClients.SelectedItem.Value) & ",Site_ID=" & SiteID & ",Tank_ModifiedDate='" & Date.Now.ToString(System.Configuration.ConfigurationManager.AppSettings("DateTimeFormat")) & "',Tank_ModifiedBy=" & Session("User_ID") & ",Tank_Notes='" & TankNotes & "' WHERE Tank_ID=" & Session("Tank") & "")
         Else
             'INSERT
             Dim OleDBTable As New DataTable
-            OleDBTable = SQLServer.ExecuteDataTable(GetDBSettings(), "INSERT INTO Tanks(Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_CreatedDate,Tank_CreatedBy,Tank_ModifiedDate,Tank_ModifiedBy,Tank_Notes,Deleted) VALUES('" & TankReference & "','" & TankName & "'," & CInt(ddClients.SelectedItem.Value) & "," & SiteID & ",'" & Date.Now.ToString(Configuration.ConfigurationManager.AppSettings("DateTimeFormat")) & "'," & Session("User_ID") & ",'" & Date.Now.ToString(Configuration.ConfigurationManager.AppSettings("DateTimeFormat")) & "'," & Session("User_ID") & ",'" & TankNotes & "',0) ")
+            OleDBTable = SQLServer.ExecuteDataTable(GetDBSettings(), "INSERT INTO Tanks(Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_CreatedDate,Tank_CreatedBy,Tank_ModifiedDate,Tank_ModifiedBy,Tank_Notes,Deleted) VALUES('" & TankReference & "','" & TankName & "'," & CInt(ddClients.SelectedItem.Value) & "," & SiteID & ",'" & Date.Now.ToString(System.Configuration.ConfigurationManager.AppSettings("DateTimeFormat")) & "'," & Session("User_ID") & ",'" & Date.Now.ToString(System.Configuration.ConfigurationManager.AppSettings("DateTimeFormat")) & "'," & Session("User_ID") & ",'" & TankNotes & "',0) ")
         End If
 
         'Re-load data grid

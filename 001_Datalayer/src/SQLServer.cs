@@ -23,7 +23,7 @@ namespace Datalayer
 	/// SQLLogin open their own connection and close it in finally. Overloads that take an
 	/// SqlConnection leave the connection state to the caller.
 	/// </summary>
-	public class OLEDB
+	public class SQLServer
 	{
 
 		public enum nlDataType
