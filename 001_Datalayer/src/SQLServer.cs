@@ -47,8 +47,7 @@ namespace Datalayer
 			
 							SQLLogin SQLLogin = new SQLLogin();
 
-							// PassWord is read from the same SQLUsername key as UserName.
-							SQLLogin.PassWord = ConfigurationSettings.AppSettings["SQLUsername"];
+							SQLLogin.PassWord = ConfigurationSettings.AppSettings["SQLPassword"];
 							SQLLogin.Database = ConfigurationSettings.AppSettings["DatabaseName"];
 
 							SQLLogin.UserName = ConfigurationSettings.AppSettings["SQLUsername"];
