@@ -3,6 +3,7 @@
 # database created from 002_BriveZa/src/App_Data/schema.sql when it is new, and the SQL Server
 # stand-in (stubs/SqlServer, built by the solution) on the port its settings.json gives.
 set -euo pipefail
+bash "$(dirname "$0")/packages.sh"
 cd "$(dirname "$0")/.."
 run=$PWD/.run
 data=$run/mariadb
@@ -34,10 +35,7 @@ if [ -z "$(sql -N -e "SHOW DATABASES LIKE '$db'")" ]; then
 fi
 
 # The SQL Server stand-in, restarted so that it runs the code just built.
-if [ -f "$run/sqlserver.pid" ]; then
-	kill "$(cat "$run/sqlserver.pid")" 2>/dev/null || true
-	sleep 1
-fi
+bash tools/stop.sh sqlserver
 dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll </dev/null >"$run/sqlserver.log" 2>&1 &
 echo $! >"$run/sqlserver.pid"
 for _ in $(seq 30); do

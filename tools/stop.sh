@@ -1,7 +1,12 @@
 #!/usr/bin/env bash
-# Stops the services that the start and test commands started (each has a .pid file in .run).
+# Stops the services that the start and test commands started, each named by its .pid file in
+# .run: those named as arguments (mail, fastcgi, nginx, sqlserver, mariadb), or all of them.
 cd "$(dirname "$0")/.."
-for pidfile in .run/*.pid; do
+if [ $# -eq 0 ]; then
+	set -- $(ls .run 2>/dev/null | sed -n 's/\.pid$//p')
+fi
+for name in "$@"; do
+	pidfile=.run/$name.pid
 	[ -f "$pidfile" ] && kill "$(cat "$pidfile")" 2>/dev/null
 	rm -f "$pidfile"
 done

@@ -1,10 +1,9 @@
 #!/usr/bin/env bash
-# The test command: installs what is missing, builds everything and runs all tests.
+# The test command: installs what is missing, builds everything, starts the site and the services
+# its tests need (tools/start.sh), runs all tests and stops the services again.
 set -euo pipefail
 cd "$(dirname "$0")/.."
-bash tools/packages.sh
-dotnet build BriveZa.sln
 trap 'bash tools/stop.sh' EXIT
-bash tools/db.sh
+bash tools/start.sh
 # Windows Forms (Dropdown.FillCombo's ComboBox) needs a display under Mono.
 xvfb-run -a dotnet test BriveZa.sln --no-build
