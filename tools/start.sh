@@ -15,7 +15,7 @@ bash tools/stop.sh mail fastcgi nginx
 # Mail stand-in: STARTTLS with a certificate made here and trusted by Mono; OpenSSL 3 needs a
 # lower security level for the signature algorithms that Mono's TLS offers.
 if [ ! -f "$run/mail-cert.pem" ]; then
-	openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=localhost" -addext "subjectAltName=DNS:localhost" \
+	openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=localhost/O=BriveZa mail $(date +%s%N)" -addext "subjectAltName=DNS:localhost" \
 		-keyout "$run/mail-key.pem" -out "$run/mail-cert.pem" 2>/dev/null
 	cert-sync --user "$run/mail-cert.pem" >/dev/null
 fi
