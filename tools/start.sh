@@ -17,8 +17,9 @@ bash tools/stop.sh mail fastcgi nginx
 if [ ! -f "$run/mail-cert.pem" ]; then
 	openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=localhost/O=BriveZa mail $(date +%s%N)" -addext "subjectAltName=DNS:localhost" \
 		-keyout "$run/mail-key.pem" -out "$run/mail-cert.pem" 2>/dev/null
-	cert-sync --user "$run/mail-cert.pem" >/dev/null
 fi
+# cert-sync makes Mono's store hold just this certificate, so it runs at every start.
+cert-sync --user "$run/mail-cert.pem" >/dev/null
 printf 'openssl_conf = conf\n[conf]\nssl_conf = ssl\n[ssl]\nsystem_default = tls\n[tls]\nCipherString = DEFAULT@SECLEVEL=0\n' >"$run/openssl.cnf"
 rm -rf "$run/mail"
 OPENSSL_CONF=$run/openssl.cnf /usr/bin/python3 stubs/Mail/smtp.py "$site/Web.config" "$run/mail" \

@@ -40,7 +40,7 @@ Public Class Browser
 
     ''' <summary>Clicks the submit button or image button whose ID is given.</summary>
     Public Function Click(id As String) As Browser
-        Dim tag As Match = Regex.Match(Html, "<input[^>]*\bname=""([^""]*\$" & id & "|" & id & ")""[^>]*>")
+        Dim tag As Match = Regex.Match(Html, "<input[^>]*\bname=""([^""]*\$" & Regex.Escape(id) & "|" & Regex.Escape(id) & ")""[^>]*>")
         If Not tag.Success Then Throw New ArgumentException("No button " & id & " on " & Url.ToString())
         Dim name As String = tag.Groups(1).Value
         Dim posted As New List(Of KeyValuePair(Of String, String))(Fields)
@@ -55,11 +55,21 @@ Public Class Browser
 
     ''' <summary>Posts back as a LinkButton or an AutoPostBack control does.</summary>
     Public Function PostBack(id As String, Optional argument As String = "") As Browser
-        Dim target As Match = Regex.Match(Html, "__doPostBack\(&#39;([^&]*\$" & id & "|" & id & ")&#39;|__doPostBack\('([^']*\$" & id & "|" & id & ")'")
-        Dim name As String = If(target.Success, target.Groups(1).Value & target.Groups(2).Value, FieldName(id))
+        Dim target As Match = Regex.Match(Html, "__doPostBack\((?:&#39;|')([^&']*\$" & Regex.Escape(id) & "|" & Regex.Escape(id) & ")(?:&#39;|')")
+        Dim name As String = If(target.Success, target.Groups(1).Value, FieldName(id))
         SetField("__EVENTTARGET", name)
         SetField("__EVENTARGUMENT", argument)
         Return Post(Fields)
+    End Function
+
+    ''' <summary>The full name of the LinkButton with the given ID in the grid row that shows the text.</summary>
+    Public Function LinkInRow(text As String, id As String) As String
+        For Each row As Match In Regex.Matches(Html, "<tr[^>]*>(.*?)</tr>", RegexOptions.Singleline)
+            If row.Value.Contains(text) Then
+                Return Regex.Match(row.Value, "__doPostBack\((?:&#39;|')([^&']*\$" & id & ")(?:&#39;|')").Groups(1).Value
+            End If
+        Next
+        Return Nothing
     End Function
 
     ''' <summary>The text inside the element whose ID is given, tags removed and decoded.</summary>
@@ -100,7 +110,7 @@ Public Class Browser
         Dim form As New StringBuilder
         For Each field As KeyValuePair(Of String, String) In posted
             If form.Length > 0 Then form.Append("&")
-            form.Append(Uri.EscapeDataString(field.Key)).Append("=").Append(Uri.EscapeDataString(If(field.Value, "")))
+            form.Append(WebUtility.UrlEncode(field.Key)).Append("=").Append(WebUtility.UrlEncode(If(field.Value, "")))
         Next
         Dim action As String = WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*\baction=""([^""]*)""").Groups(1).Value)
         Return Request(New Uri(Url, action), Encoding.ASCII.GetBytes(form.ToString()))
@@ -168,7 +178,7 @@ Public Class Browser
         For Each input As Match In Regex.Matches(Html, "<input[^>]*>")
             Dim type As String = If(Attribute(input.Value, "type"), "text").ToLowerInvariant()
             Dim name As String = Attribute(input.Value, "name")
-            If name Is Nothing OrElse type = "submit" OrElse type = "image" OrElse type = "button" OrElse type = "file" Then Continue For
+            If name Is Nothing OrElse input.Value.Contains("disabled=") OrElse type = "submit" OrElse type = "image" OrElse type = "button" OrElse type = "file" Then Continue For
             If (type = "checkbox" OrElse type = "radio") AndAlso Not input.Value.Contains("checked") Then Continue For
             Fields.Add(New KeyValuePair(Of String, String)(name, If(Attribute(input.Value, "value"), If(type = "checkbox", "on", ""))))
         Next
@@ -176,6 +186,7 @@ Public Class Browser
             Fields.Add(New KeyValuePair(Of String, String)(area.Groups(1).Value, WebUtility.HtmlDecode(area.Groups(2).Value).TrimStart(ChrW(13), ChrW(10))))
         Next
         For Each dropdown As Match In Regex.Matches(Html, "<select[^>]*\bname=""([^""]*)""[^>]*>(.*?)</select>", RegexOptions.Singleline)
+            If Regex.IsMatch(dropdown.Value, "^<select[^>]*disabled=") Then Continue For
             Dim chosen As Match = Regex.Match(dropdown.Groups(2).Value, "<option[^>]*selected[^>]*value=""([^""]*)""|<option[^>]*value=""([^""]*)""[^>]*selected")
             If Not chosen.Success Then chosen = Regex.Match(dropdown.Groups(2).Value, "<option[^>]*value=""([^""]*)""")
             If chosen.Success Then Fields.Add(New KeyValuePair(Of String, String)(dropdown.Groups(1).Value, WebUtility.HtmlDecode(chosen.Groups(1).Value & chosen.Groups(2).Value)))

@@ -37,6 +37,35 @@ Public Module TestSite
         Return CInt(Scalar("SELECT User_ID FROM Users WHERE Username='" & username & "'"))
     End Function
 
+    ''' <summary>Adds a client and returns its Client_ID.</summary>
+    Public Function CreateClient(reference As String, name As String, Optional email As String = "") As Integer
+        Datalayer.SQLServer.ExecuteDDL(Login(), "INSERT INTO Clients (Client_Reference, Client_Name, Client_ContactPerson, Client_ContactMobile, Client_ContactEmail, Client_Logo, Client_CreatedDate, Client_CreatedBy, Client_Notes, Deleted) " &
+            "VALUES ('" & reference & "', '" & name & "', 'Contact', '555', '" & email & "', 'Images/GARRITIXLogo.jpg', NOW(), 0, '', 0)")
+        Return CInt(Scalar("SELECT MAX(Client_ID) FROM Clients WHERE Client_Name='" & name & "'"))
+    End Function
+
+    ''' <summary>Adds a site of the client, managed by the user, and returns its Site_ID.</summary>
+    Public Function CreateSite(clientId As Integer, name As String, Optional userId As Integer = 0) As Integer
+        Datalayer.SQLServer.ExecuteDDL(Login(), "INSERT INTO Sites (Site_Reference, Site_Name, Client_ID, User_ID, Site_CreatedDate, Site_CreatedBy, Site_Notes, Deleted) " &
+            "VALUES ('REF" & name & "', '" & name & "', " & clientId & ", " & userId & ", NOW(), 0, '', 0)")
+        Return CInt(Scalar("SELECT MAX(Site_ID) FROM Sites WHERE Site_Name='" & name & "'"))
+    End Function
+
+    ''' <summary>Adds a tank at the site and returns its Tank_ID.</summary>
+    Public Function CreateTank(clientId As Integer, siteId As Integer, name As String) As Integer
+        Datalayer.SQLServer.ExecuteDDL(Login(), "INSERT INTO Tanks (Tank_Reference, Tank_Name, Client_ID, Site_ID, Tank_CreatedDate, Tank_CreatedBy, Tank_Notes, Deleted) " &
+            "VALUES ('REF" & name & "', '" & name & "', " & clientId & ", " & siteId & ", NOW(), 0, '', 0)")
+        Return CInt(Scalar("SELECT MAX(Tank_ID) FROM Tanks WHERE Tank_Name='" & name & "'"))
+    End Function
+
+    ''' <summary>Adds a valve calibrated on the given date, due a year later, and returns its Valve_ID.</summary>
+    Public Function CreateValve(clientId As Integer, siteId As Integer, reference As String, status As Integer, Optional calibrated As Date = Nothing, Optional notes As String = "") As Integer
+        If calibrated = Nothing Then calibrated = Date.Today
+        Datalayer.SQLServer.ExecuteDDL(Login(), "INSERT INTO Valves (Valve_Reference, Client_ID, Site_ID, Tank_ID, Valve_Size, Valve_Model, Valve_Type, Valve_Description, Valve_Status, Valve_TankNumber, Valve_CalibrationDate, Valve_CalibrationCert, Valve_CalibratedSetPres, Valve_CalibratedsetVac, Valve_Notes, Valve_DueDate, Valve_DaysOverdue, Valve_CreatedDate, Valve_CreatedBy, Valve_ModifiedDate, Valve_ModifiedBy, Deleted) " &
+            "VALUES ('" & reference & "', " & clientId & ", " & siteId & ", 0, 2.5, 'Model" & reference & "', 'Type" & reference & "', 'Description" & reference & "', " & status & ", 'T" & reference & "', '" & calibrated.ToString("yyyy-MM-dd") & "', 'Cert" & reference & "', 'Pres" & reference & "', 'Vac" & reference & "', '" & notes & "', '" & calibrated.AddYears(1).ToString("yyyy-MM-dd") & "', 0, NOW(), 0, NOW(), 0, 0)")
+        Return CInt(Scalar("SELECT MAX(Valve_ID) FROM Valves WHERE Valve_Reference='" & reference & "'"))
+    End Function
+
     ''' <summary>Opens the sign-in page and posts the username, password and the captcha shown.</summary>
     Public Function SignIn(username As String, password As String) As Browser
         Dim browser As New Browser

@@ -123,6 +123,7 @@ Partial Public Class Dashboard
                 Response.AddHeader("content-disposition", "attachment; filename=" & Replace(ReportTitle, " ", "").ToUpper & "_" & Date.Now.ToString("yyyyMMddHHmmss").ToString & "." & mext)
                 Response.BinaryWrite(mbytes)
                 Response.Flush()
+                Response.End()
             Catch ex As Exception
 
             End Try

@@ -92,8 +92,10 @@ Partial Public Class Dashboard
         DataTable.Columns(10).ColumnName = "Tank Number"
         DataTable.Columns(11).ColumnName = "Calibration Date"
         DataTable.Columns(12).ColumnName = "Calibration Certificate"
-        DataTable.Columns(13).ColumnName = "Calibration Set Pres."
-        DataTable.Columns(14).ColumnName = "Calibration Set Vac."
+        ' No dot in a column name: the host's DataGrid reads each column through DataBinder.Eval,
+        ' which takes a dot as a property path.
+        DataTable.Columns(13).ColumnName = "Calibration Set Pres"
+        DataTable.Columns(14).ColumnName = "Calibration Set Vac"
         DataTable.Columns(15).ColumnName = "Notes"
         DataTable.Columns(16).ColumnName = "Calibration Due Date"
         DataTable.Columns(17).ColumnName = "Days Overdue"

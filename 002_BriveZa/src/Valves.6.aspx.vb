@@ -71,8 +71,10 @@ Partial Public Class Valves
         dtExcelTable.Columns(10).ColumnName = "Tank Number"
         dtExcelTable.Columns(11).ColumnName = "Calibration Date"
         dtExcelTable.Columns(12).ColumnName = "Calibration Certificate"
-        dtExcelTable.Columns(13).ColumnName = "Calibration Set Pres."
-        dtExcelTable.Columns(14).ColumnName = "Calibration Set Vac."
+        ' No dot in a column name: the host's DataGrid reads each column through DataBinder.Eval,
+        ' which takes a dot as a property path.
+        dtExcelTable.Columns(13).ColumnName = "Calibration Set Pres"
+        dtExcelTable.Columns(14).ColumnName = "Calibration Set Vac"
         dtExcelTable.Columns(15).ColumnName = "Notes"
         dtExcelTable.Columns(16).ColumnName = "Calibration Due Date"
         dtExcelTable.Columns(17).ColumnName = "Days Overdue"

@@ -1,0 +1,177 @@
+Imports System.Text
+Imports System.Text.RegularExpressions
+Imports Xunit
+
+''' <summary>Dashboard.aspx: the valves by client and site, filters, search, notes, export and report.</summary>
+Public Class DashboardTests
+
+    ''' <summary>A client (reference ACME, whose report definitions ship with the site) with two sites.</summary>
+    Private Class Fixture
+        Public Client As Integer
+        Public ClientName As String = Unique("Client")
+        Public SiteA As Integer
+        Public SiteAName As String = Unique("A")
+        Public SiteB As Integer
+        Public Prefix As String = Unique("V")
+
+        Public Sub New(Optional siteManager As Integer = 0)
+            Client = CreateClient("ACME", ClientName)
+            SiteA = CreateSite(Client, SiteAName, siteManager)
+            SiteB = CreateSite(Client, "Z" & SiteAName, 0)
+        End Sub
+
+        ''' <summary>Adds a valve of each status at each site: references Prefix &amp; site letter &amp; status.</summary>
+        Public Sub AddValves()
+            For status As Integer = 0 To 3
+                CreateValve(Client, SiteA, Prefix & "A" & status, status)
+                CreateValve(Client, SiteB, Prefix & "B" & status, status)
+            Next
+        End Sub
+
+        ''' <summary>The references of this fixture's valves that the grid shows.</summary>
+        Public Function Shown(browser As Browser) As String
+            Dim found As New List(Of String)
+            For Each site As String In {"A", "B"}
+                For status As Integer = 0 To 3
+                    If browser.Html.Contains(">" & Prefix & site & status & "<") Then found.Add(site & status)
+                Next
+            Next
+            Return String.Join(" ", found)
+        End Function
+    End Class
+
+    Private Shared Function SelectSite(browser As Browser, fixture As Fixture, site As Integer) As Browser
+        browser.SetField("ddClient", fixture.Client.ToString()).PostBack("ddClient")
+        Return browser.SetField("ddSite", site.ToString())
+    End Function
+
+    <Fact>
+    Public Sub ListFollowsTheUsersClientAndSites()
+        Dim staffFixture As New Fixture
+        staffFixture.AddValves()
+        Dim other As New Fixture
+        other.AddValves()
+
+        Dim staff As Browser = SignInNewUser(2, 0)
+        Assert.Equal("A0 A1 A2 A3 B0 B1 B2 B3", staffFixture.Shown(staff))
+        Assert.Equal("A0 A1 A2 A3 B0 B1 B2 B3", other.Shown(staff))
+
+        Dim clientUser As Browser = SignInNewUser(1, staffFixture.Client)
+        Assert.Contains("aspNetDisabled", Regex.Match(clientUser.Html, "<select[^>]*ddClient[^>]*>").Value)
+        Assert.Equal("A0 A1 A2 A3 B0 B1 B2 B3", staffFixture.Shown(clientUser))
+        Assert.Equal("", other.Shown(clientUser))
+
+        Dim username As String = Unique("manager")
+        Dim managerId As Integer = CreateUser(username, "pw", 0, 0)
+        Dim managed As New Fixture(managerId)
+        managed.AddValves()
+        Datalayer.SQLServer.ExecuteDDL(Login(), "UPDATE Users SET Client_ID=" & managed.Client & " WHERE User_ID=" & managerId)
+        Dim manager As Browser = SignIn(username, "pw")
+        Assert.Equal("A0 A1 A2 A3", managed.Shown(manager))
+        Assert.DoesNotContain(">All Sites<", manager.Html)
+    End Sub
+
+    <Fact>
+    Public Sub EachStatusButtonListsOnlyItsValves()
+        Dim fixture As New Fixture
+        fixture.AddValves()
+        Dim buttons As String() = {"bttnRecentlyCalibrated", "bttnCalibratedLongAgo", "bttnDueIn30days", "bttnOverdue"}
+
+        Dim browser As Browser = SignInNewUser(2, 0)
+        For status As Integer = 0 To 3
+            Assert.Equal("A" & status & " B" & status, fixture.Shown(browser.PostBack(buttons(status))))
+        Next
+        Assert.Equal("A0 A1 A2 A3 B0 B1 B2 B3", fixture.Shown(browser.PostBack("bttnShowAll")))
+
+        browser.SetField("ddClient", fixture.Client.ToString()).PostBack("ddClient")
+        Assert.Equal("B3", fixture.Shown(browser.PostBack("bttnShowAll").SetField("ddSite", fixture.SiteB.ToString()).PostBack("bttnOverdue")))
+        For status As Integer = 0 To 3
+            Assert.Equal("A" & status, fixture.Shown(browser.SetField("ddSite", fixture.SiteA.ToString()).PostBack(buttons(status))))
+            Assert.Equal("A" & status & " B" & status, fixture.Shown(browser.SetField("ddSite", "0").PostBack(buttons(status))))
+        Next
+        Assert.Equal("A0 A1 A2 A3", fixture.Shown(browser.SetField("ddSite", fixture.SiteA.ToString()).PostBack("bttnShowAll")))
+    End Sub
+
+    <Fact>
+    Public Sub SearchFindsValvesByEachField()
+        Dim fixture As New Fixture
+        Dim reference As String = fixture.Prefix & "A1"
+        CreateValve(fixture.Client, fixture.SiteA, reference, 1, Date.Today, "Notes" & reference)
+        Dim browser As Browser = SignInNewUser(2, 0)
+
+        For Each value As String In {"Description", "Notes", "", "Model", "Type", "T", "Cert", "Pres", "Vac"}
+            Assert.Equal("A1", fixture.Shown(browser.SetField("txtSearch", value & reference).Click("bttnValvesSearch")))
+        Next
+        Assert.Equal("", fixture.Shown(browser.SetField("txtSearch", Unique("none")).Click("bttnValvesSearch")))
+    End Sub
+
+    <Fact>
+    Public Sub NotesLinkOpensThePopupWithTheNotesEncoded()
+        Dim fixture As New Fixture
+        Dim reference As String = fixture.Prefix & "A0"
+        CreateValve(fixture.Client, fixture.SiteA, reference, 0, Date.Today, "Check <b>seal</b> & spring")
+        Dim browser As Browser = SignInNewUser(2, 0)
+        Assert.Contains("display:none", Regex.Match(browser.Html, "<div[^>]*PanelCompanySite""[^>]*>").Value)
+
+        browser.PostBack(browser.LinkInRow(">" & reference & "<", "bttnValveNotes"))
+
+        Assert.Contains("Check &amp;lt;b&amp;gt;seal&amp;lt;/b&amp;gt; &amp;amp; spring", browser.Html)
+        Assert.DoesNotContain("display:none", Regex.Match(browser.Html, "<div[^>]*PanelCompanySite""[^>]*>").Value)
+    End Sub
+
+    <Fact>
+    Public Sub DetailsAndAddGoToTheValvePage()
+        Dim fixture As New Fixture
+        Dim id As Integer = CreateValve(fixture.Client, fixture.SiteA, fixture.Prefix & "A0", 0)
+        Dim browser As Browser = SignInNewUser(2, 0)
+        browser.PostBack(browser.LinkInRow(">" & fixture.Prefix & "A0<", "bttnValveDetails"))
+        Assert.Equal("/Valves.aspx?ID=" & id, browser.Url.PathAndQuery)
+        Assert.Equal("/Valves.aspx?ID=0", SignInNewUser(2, 0).Click("bttnValvesAdd").Url.PathAndQuery)
+        Assert.DoesNotContain("bttnValvesAdd", SignInNewUser(1, fixture.Client).Html)
+    End Sub
+
+    <Fact>
+    Public Sub ExportListsTheValvesWithNames()
+        Dim fixture As New Fixture
+        fixture.AddValves()
+        Dim browser As Browser = SignInNewUser(2, 0)
+        browser.SetField("ddClient", fixture.Client.ToString()).PostBack("ddClient").PostBack("bttnOverdue").Click("bttnValvesExport")
+
+        Assert.Contains("filename=Valves.xls", browser.ContentDisposition)
+        Dim sheet As String = Encoding.UTF8.GetString(browser.Body)
+        Assert.Contains(">" & fixture.Prefix & "A3<", sheet)
+        Assert.Contains(">" & fixture.Prefix & "B3<", sheet)
+        Assert.DoesNotContain(">" & fixture.Prefix & "A2<", sheet)
+        Assert.Contains(">" & fixture.ClientName & "<", sheet)
+        Assert.Contains(">Calibration Overdue<", sheet)
+        Assert.Contains(">System Reference<", sheet)
+    End Sub
+
+    <Fact>
+    Public Sub ReportIsAPdfForAllClientsOneClientAndOneSite()
+        Dim fixture As New Fixture
+        fixture.AddValves()
+        Dim browser As Browser = SignInNewUser(2, 0)
+
+        browser.Click("bttnValvesEmail")
+        Assert.Equal("application/pdf", browser.ContentType)
+        Assert.Matches("attachment; filename=GARRITIXCLIENTS_\d{14}\.pdf", browser.ContentDisposition)
+        Assert.StartsWith("%PDF", Encoding.ASCII.GetString(browser.Body, 0, 4))
+        Assert.Contains("ReportGARRITIX", Encoding.ASCII.GetString(browser.Body))
+
+        browser.Open("Dashboard.aspx").SetField("ddClient", fixture.Client.ToString()).PostBack("ddClient").Click("bttnValvesEmail")
+        Assert.Matches("filename=GARRITIX" & fixture.ClientName.ToUpper() & "_\d{14}\.pdf", browser.ContentDisposition)
+        Dim pdf As String = Encoding.ASCII.GetString(browser.Body)
+        Assert.Contains("ReportClientACME", pdf)
+        Assert.Contains(fixture.Prefix & "B3", pdf)
+
+        browser.Open("Dashboard.aspx").SetField("ddClient", fixture.Client.ToString()).PostBack("ddClient")
+        browser.SetField("ddSite", fixture.SiteA.ToString()).Click("bttnValvesEmail")
+        Assert.Matches("filename=GARRITIX" & (fixture.ClientName & fixture.SiteAName).ToUpper() & "_\d{14}\.pdf", browser.ContentDisposition)
+        pdf = Encoding.ASCII.GetString(browser.Body)
+        Assert.Contains("ReportACMESiteManager", pdf)
+        Assert.Contains(fixture.Prefix & "A3", pdf)
+        Assert.DoesNotContain(fixture.Prefix & "B3", pdf)
+    End Sub
+
+End Class
