@@ -11,6 +11,8 @@ bash tools/packages.sh
 dotnet build BriveZa.sln
 bash tools/db.sh
 bash tools/stop.sh mail fastcgi nginx
+# Uploaded logos and the scheduler's reports are kept in Files.
+mkdir -p "$site/Files"
 
 # Mail stand-in: STARTTLS with a certificate made here and trusted by Mono; OpenSSL 3 needs a
 # lower security level for the signature algorithms that Mono's TLS offers.

@@ -25,8 +25,7 @@ Public Class MasterPageTests
     <Fact>
     Public Sub LogoIsTheClients()
         Dim logo As String = "Files/" & Unique("logo") & ".png"
-        Datalayer.SQLServer.ExecuteDDL(Login(), "INSERT INTO Clients (Client_Name, Client_Logo, Deleted) VALUES ('Logo client', '" & logo & "', 0)")
-        Dim clientId As Integer = CInt(Scalar("SELECT Client_ID FROM Clients WHERE Client_Logo='" & logo & "'"))
+        Dim clientId As Integer = CreateClient("LOGO", Unique("Client"), "", logo)
         Assert.Contains("src=""" & logo & """", SignInNewUser(1, clientId).Open("Profile.aspx").Html)
         Assert.Contains("src=""Images/GARRITIXLogo.jpg""", SignInNewUser(2, 0).Open("Profile.aspx").Html)
     End Sub

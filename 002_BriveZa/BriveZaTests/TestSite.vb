@@ -38,23 +38,23 @@ Public Module TestSite
     End Function
 
     ''' <summary>Adds a client and returns its Client_ID.</summary>
-    Public Function CreateClient(reference As String, name As String, Optional email As String = "") As Integer
-        Datalayer.SQLServer.ExecuteDDL(Login(), "INSERT INTO Clients (Client_Reference, Client_Name, Client_ContactPerson, Client_ContactMobile, Client_ContactEmail, Client_Logo, Client_CreatedDate, Client_CreatedBy, Client_Notes, Deleted) " &
-            "VALUES ('" & reference & "', '" & name & "', 'Contact', '555', '" & email & "', 'Images/GARRITIXLogo.jpg', NOW(), 0, '', 0)")
+    Public Function CreateClient(reference As String, name As String, Optional email As String = "", Optional logo As String = "Images/GARRITIXLogo.jpg") As Integer
+        Datalayer.SQLServer.ExecuteDDL(Login(), "INSERT INTO Clients (Client_Reference, Client_Name, Client_ContactPerson, Client_ContactMobile, Client_ContactEmail, Client_Logo, Client_CreatedDate, Client_CreatedBy, Client_ModifiedDate, Client_ModifiedBy, Client_Notes, Deleted) " &
+            "VALUES ('" & reference & "', '" & name & "', 'Contact', '555', '" & email & "', '" & logo & "', NOW(), 0, NOW(), 0, '', 0)")
         Return CInt(Scalar("SELECT MAX(Client_ID) FROM Clients WHERE Client_Name='" & name & "'"))
     End Function
 
     ''' <summary>Adds a site of the client, managed by the user, and returns its Site_ID.</summary>
     Public Function CreateSite(clientId As Integer, name As String, Optional userId As Integer = 0) As Integer
-        Datalayer.SQLServer.ExecuteDDL(Login(), "INSERT INTO Sites (Site_Reference, Site_Name, Client_ID, User_ID, Site_CreatedDate, Site_CreatedBy, Site_Notes, Deleted) " &
-            "VALUES ('REF" & name & "', '" & name & "', " & clientId & ", " & userId & ", NOW(), 0, '', 0)")
+        Datalayer.SQLServer.ExecuteDDL(Login(), "INSERT INTO Sites (Site_Reference, Site_Name, Client_ID, User_ID, Site_CreatedDate, Site_CreatedBy, Site_ModifiedDate, Site_ModifiedBy, Site_Notes, Deleted) " &
+            "VALUES ('REF" & name & "', '" & name & "', " & clientId & ", " & userId & ", NOW(), 0, NOW(), 0, '', 0)")
         Return CInt(Scalar("SELECT MAX(Site_ID) FROM Sites WHERE Site_Name='" & name & "'"))
     End Function
 
     ''' <summary>Adds a tank at the site and returns its Tank_ID.</summary>
     Public Function CreateTank(clientId As Integer, siteId As Integer, name As String) As Integer
-        Datalayer.SQLServer.ExecuteDDL(Login(), "INSERT INTO Tanks (Tank_Reference, Tank_Name, Client_ID, Site_ID, Tank_CreatedDate, Tank_CreatedBy, Tank_Notes, Deleted) " &
-            "VALUES ('REF" & name & "', '" & name & "', " & clientId & ", " & siteId & ", NOW(), 0, '', 0)")
+        Datalayer.SQLServer.ExecuteDDL(Login(), "INSERT INTO Tanks (Tank_Reference, Tank_Name, Client_ID, Site_ID, Tank_CreatedDate, Tank_CreatedBy, Tank_ModifiedDate, Tank_ModifiedBy, Tank_Notes, Deleted) " &
+            "VALUES ('REF" & name & "', '" & name & "', " & clientId & ", " & siteId & ", NOW(), 0, NOW(), 0, '', 0)")
         Return CInt(Scalar("SELECT MAX(Tank_ID) FROM Tanks WHERE Tank_Name='" & name & "'"))
     End Function
 
@@ -78,6 +78,12 @@ Public Module TestSite
         Dim username As String = Unique("user")
         CreateUser(username, "pw", level, clientId)
         Return SignIn(username, "pw")
+    End Function
+
+    ''' <summary>Whether the page shows the popup panel whose ID is given.</summary>
+    Public Function PopupShown(browser As Browser, panel As String) As Boolean
+        Dim tag As String = Regex.Match(browser.Html, "<div[^>]*id=""\w*_" & panel & """[^>]*>").Value
+        Return tag <> "" AndAlso Not tag.Contains("display:none")
     End Function
 
     ''' <summary>The messages in the Maildir sent to the address, decoded.</summary>
