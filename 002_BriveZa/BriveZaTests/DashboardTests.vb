@@ -5,51 +5,11 @@ Imports Xunit
 ''' <summary>Dashboard.aspx: the valves by client and site, filters, search, notes, export and report.</summary>
 Public Class DashboardTests
 
-    ''' <summary>A client (reference ACME, whose report definitions ship with the site) with two sites.</summary>
-    Private Class Fixture
-        Public Client As Integer
-        Public ClientName As String = Unique("Client")
-        Public SiteA As Integer
-        Public SiteAName As String = Unique("A")
-        Public SiteB As Integer
-        Public Prefix As String = Unique("V")
-
-        Public Sub New(Optional siteManager As Integer = 0)
-            Client = CreateClient("ACME", ClientName)
-            SiteA = CreateSite(Client, SiteAName, siteManager)
-            SiteB = CreateSite(Client, "Z" & SiteAName, 0)
-        End Sub
-
-        ''' <summary>Adds a valve of each status at each site: references Prefix &amp; site letter &amp; status.</summary>
-        Public Sub AddValves()
-            For status As Integer = 0 To 3
-                CreateValve(Client, SiteA, Prefix & "A" & status, status)
-                CreateValve(Client, SiteB, Prefix & "B" & status, status)
-            Next
-        End Sub
-
-        ''' <summary>The references of this fixture's valves that the grid shows.</summary>
-        Public Function Shown(browser As Browser) As String
-            Dim found As New List(Of String)
-            For Each site As String In {"A", "B"}
-                For status As Integer = 0 To 3
-                    If browser.Html.Contains(">" & Prefix & site & status & "<") Then found.Add(site & status)
-                Next
-            Next
-            Return String.Join(" ", found)
-        End Function
-    End Class
-
-    Private Shared Function SelectSite(browser As Browser, fixture As Fixture, site As Integer) As Browser
-        browser.SetField("ddClient", fixture.Client.ToString()).PostBack("ddClient")
-        Return browser.SetField("ddSite", site.ToString())
-    End Function
-
     <Fact>
     Public Sub ListFollowsTheUsersClientAndSites()
-        Dim staffFixture As New Fixture
+        Dim staffFixture As New ValveFixture
         staffFixture.AddValves()
-        Dim other As New Fixture
+        Dim other As New ValveFixture
         other.AddValves()
 
         Dim staff As Browser = SignInNewUser(2, 0)
@@ -63,7 +23,7 @@ Public Class DashboardTests
 
         Dim username As String = Unique("manager")
         Dim managerId As Integer = CreateUser(username, "pw", 0, 0)
-        Dim managed As New Fixture(managerId)
+        Dim managed As New ValveFixture(managerId)
         managed.AddValves()
         Datalayer.SQLServer.ExecuteDDL(Login(), "UPDATE Users SET Client_ID=" & managed.Client & " WHERE User_ID=" & managerId)
         Dim manager As Browser = SignIn(username, "pw")
@@ -73,7 +33,7 @@ Public Class DashboardTests
 
     <Fact>
     Public Sub EachStatusButtonListsOnlyItsValves()
-        Dim fixture As New Fixture
+        Dim fixture As New ValveFixture
         fixture.AddValves()
         Dim buttons As String() = {"bttnRecentlyCalibrated", "bttnCalibratedLongAgo", "bttnDueIn30days", "bttnOverdue"}
 
@@ -94,7 +54,7 @@ Public Class DashboardTests
 
     <Fact>
     Public Sub SearchFindsValvesByEachField()
-        Dim fixture As New Fixture
+        Dim fixture As New ValveFixture
         Dim reference As String = fixture.Prefix & "A1"
         CreateValve(fixture.Client, fixture.SiteA, reference, 1, Date.Today, "Notes" & reference)
         Dim browser As Browser = SignInNewUser(2, 0)
@@ -107,7 +67,7 @@ Public Class DashboardTests
 
     <Fact>
     Public Sub NotesLinkOpensThePopupWithTheNotesEncoded()
-        Dim fixture As New Fixture
+        Dim fixture As New ValveFixture
         Dim reference As String = fixture.Prefix & "A0"
         CreateValve(fixture.Client, fixture.SiteA, reference, 0, Date.Today, "Check <b>seal</b> & spring")
         Dim browser As Browser = SignInNewUser(2, 0)
@@ -121,7 +81,7 @@ Public Class DashboardTests
 
     <Fact>
     Public Sub DetailsAndAddGoToTheValvePage()
-        Dim fixture As New Fixture
+        Dim fixture As New ValveFixture
         Dim id As Integer = CreateValve(fixture.Client, fixture.SiteA, fixture.Prefix & "A0", 0)
         Dim browser As Browser = SignInNewUser(2, 0)
         browser.PostBack(browser.LinkInRow(">" & fixture.Prefix & "A0<", "bttnValveDetails"))
@@ -132,7 +92,7 @@ Public Class DashboardTests
 
     <Fact>
     Public Sub ExportListsTheValvesWithNames()
-        Dim fixture As New Fixture
+        Dim fixture As New ValveFixture
         fixture.AddValves()
         Dim browser As Browser = SignInNewUser(2, 0)
         browser.SetField("ddClient", fixture.Client.ToString()).PostBack("ddClient").PostBack("bttnOverdue").Click("bttnValvesExport")
@@ -149,7 +109,7 @@ Public Class DashboardTests
 
     <Fact>
     Public Sub ReportIsAPdfForAllClientsOneClientAndOneSite()
-        Dim fixture As New Fixture
+        Dim fixture As New ValveFixture
         fixture.AddValves()
         Dim browser As Browser = SignInNewUser(2, 0)
 

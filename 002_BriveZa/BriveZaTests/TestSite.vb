@@ -117,3 +117,38 @@ Public Module TestSite
     End Function
 
 End Module
+
+''' <summary>A client (reference ACME, whose report definitions ship with the site) with two sites.</summary>
+Public Class ValveFixture
+    Public Client As Integer
+    Public ClientName As String = Unique("Client")
+    Public SiteA As Integer
+    Public SiteAName As String = Unique("A")
+    Public SiteB As Integer
+    Public Prefix As String = Unique("V")
+
+    Public Sub New(Optional siteManager As Integer = 0)
+        Client = CreateClient("ACME", ClientName)
+        SiteA = CreateSite(Client, SiteAName, siteManager)
+        SiteB = CreateSite(Client, "Z" & SiteAName, 0)
+    End Sub
+
+    ''' <summary>Adds a valve of each status at each site: references Prefix &amp; site letter &amp; status.</summary>
+    Public Sub AddValves()
+        For status As Integer = 0 To 3
+            CreateValve(Client, SiteA, Prefix & "A" & status, status)
+            CreateValve(Client, SiteB, Prefix & "B" & status, status)
+        Next
+    End Sub
+
+    ''' <summary>The references of this fixture's valves that the grid shows.</summary>
+    Public Function Shown(browser As Browser) As String
+        Dim found As New List(Of String)
+        For Each site As String In {"A", "B"}
+            For status As Integer = 0 To 3
+                If browser.Html.Contains(">" & Prefix & site & status & "<") Then found.Add(site & status)
+            Next
+        Next
+        Return String.Join(" ", found)
+    End Function
+End Class
