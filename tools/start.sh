@@ -10,7 +10,7 @@ port=8080
 bash tools/packages.sh
 dotnet build BriveZa.sln
 bash tools/db.sh
-bash tools/stop.sh mail fastcgi nginx
+bash tools/stop.sh mail fastcgi monday nginx
 # Uploaded logos and the scheduler's reports are kept in Files.
 mkdir -p "$site/Files"
 
@@ -32,6 +32,14 @@ echo $! >"$run/mail.pid"
 MONO_IOMAP=all fastcgi-mono-server4 /applications=/:"$site"/ /socket=tcp:127.0.0.1:9000 \
 	</dev/null >"$run/fastcgi.log" 2>&1 &
 echo $! >"$run/fastcgi.pid"
+# A second instance with its clock on the next Monday (today on a Monday), where the scheduler
+# sends its weekly reports. It serves the same folder through a link of its own.
+monday=$(( (8 - $(date +%u)) % 7 ))
+ln -sfn "$site" "$run/monday-site"
+LD_PRELOAD=/usr/lib/x86_64-linux-gnu/faketime/libfaketime.so.1 FAKETIME="+${monday}d" FAKETIME_DONT_FAKE_MONOTONIC=1 \
+	MONO_IOMAP=all fastcgi-mono-server4 /applications=/:"$run/monday-site"/ /socket=tcp:127.0.0.1:9001 \
+	</dev/null >"$run/monday.log" 2>&1 &
+echo $! >"$run/monday.pid"
 mkdir -p "$run/nginx"
 cat >"$run/nginx.conf" <<CONF
 pid $run/nginx.pid;
@@ -48,6 +56,17 @@ http {
 		index Default.aspx;
 		location / {
 			fastcgi_pass 127.0.0.1:9000;
+			include /etc/nginx/fastcgi_params;
+			fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
+			fastcgi_param PATH_INFO "";
+		}
+	}
+	server {
+		listen 127.0.0.1:$((port + 1));
+		root $run/monday-site;
+		index Default.aspx;
+		location / {
+			fastcgi_pass 127.0.0.1:9001;
 			include /etc/nginx/fastcgi_params;
 			fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
 			fastcgi_param PATH_INFO "";

@@ -30,6 +30,11 @@ Public Class Browser
         Return Request(New Uri(SiteURL, path), Nothing)
     End Function
 
+    ''' <summary>Opens a page of the site's second instance, whose clock is on the next Monday.</summary>
+    Public Function OpenOnMonday(path As String) As Browser
+        Return Request(New Uri(New Uri(ConfigurationManager.AppSettings("MondaySiteURL")), path), Nothing)
+    End Function
+
     ''' <summary>Sets the form field of the control whose ID is given.</summary>
     Public Function SetField(id As String, value As String) As Browser
         Dim name As String = FieldName(id)
