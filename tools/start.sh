@@ -41,6 +41,22 @@ LD_PRELOAD=/usr/lib/x86_64-linux-gnu/faketime/libfaketime.so.1 FAKETIME="+${mond
 	</dev/null >"$run/monday.log" 2>&1 &
 echo $! >"$run/monday.pid"
 mkdir -p "$run/nginx"
+# An nginx server block: listen port, web root, FastCGI port.
+server() {
+	cat <<BLOCK
+	server {
+		listen 127.0.0.1:$1;
+		root $2;
+		index Default.aspx;
+		location / {
+			fastcgi_pass 127.0.0.1:$3;
+			include /etc/nginx/fastcgi_params;
+			fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
+			fastcgi_param PATH_INFO "";
+		}
+	}
+BLOCK
+}
 cat >"$run/nginx.conf" <<CONF
 pid $run/nginx.pid;
 error_log $run/nginx/error.log;
@@ -50,28 +66,8 @@ http {
 	client_body_temp_path $run/nginx;
 	fastcgi_temp_path $run/nginx;
 	client_max_body_size 20m;
-	server {
-		listen 127.0.0.1:$port;
-		root $site;
-		index Default.aspx;
-		location / {
-			fastcgi_pass 127.0.0.1:9000;
-			include /etc/nginx/fastcgi_params;
-			fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
-			fastcgi_param PATH_INFO "";
-		}
-	}
-	server {
-		listen 127.0.0.1:$((port + 1));
-		root $run/monday-site;
-		index Default.aspx;
-		location / {
-			fastcgi_pass 127.0.0.1:9001;
-			include /etc/nginx/fastcgi_params;
-			fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
-			fastcgi_param PATH_INFO "";
-		}
-	}
+$(server "$port" "$site" 9000)
+$(server $((port + 1)) "$run/monday-site" 9001)
 }
 CONF
 MONO_IOMAP=all nginx -c "$run/nginx.conf" -p "$run/nginx" </dev/null >/dev/null 2>&1
