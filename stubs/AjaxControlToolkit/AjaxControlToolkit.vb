@@ -17,8 +17,6 @@ Namespace AjaxControlToolkit
         Public Property PopupControlID As String
         Public Property BackgroundCssClass As String
         Public Property CancelControlID As String
-        Public Property OkControlID As String
-        Public Property DropShadow As Boolean
 
         Private m_Shown As Boolean
 

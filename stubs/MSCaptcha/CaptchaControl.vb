@@ -12,8 +12,7 @@ Namespace MSCaptcha
         Inherits WebControl
 
         Private Const Letters As String = "ABCDEFGHJKLMNPQRSTUVWXYZ23456789"
-
-        Public Property CaptchaLength As Integer = 5
+        Private Const CodeLength As Integer = 5
 
         Private m_UserValidated As Boolean
 
@@ -35,7 +34,7 @@ Namespace MSCaptcha
         End Sub
 
         Protected Overrides Sub RenderContents(writer As HtmlTextWriter)
-            Dim bytes(CaptchaLength - 1) As Byte
+            Dim bytes(CodeLength - 1) As Byte
             Using rng As RandomNumberGenerator = RandomNumberGenerator.Create()
                 rng.GetBytes(bytes)
             End Using
