@@ -117,8 +117,7 @@ Public Class Browser
             If form.Length > 0 Then form.Append("&")
             form.Append(WebUtility.UrlEncode(field.Key)).Append("=").Append(WebUtility.UrlEncode(If(field.Value, "")))
         Next
-        Dim action As String = WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*\baction=""([^""]*)""").Groups(1).Value)
-        Return Request(New Uri(Url, action), Encoding.ASCII.GetBytes(form.ToString()))
+        Return Request(FormAction(), Encoding.ASCII.GetBytes(form.ToString()))
     End Function
 
     ''' <summary>Posts a multipart form, with one file, to the page's form.</summary>
@@ -138,8 +137,11 @@ Public Class Browser
         write("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & FieldName(fileId) & """; filename=""" & fileName & """" & vbCrLf & "Content-Type: application/octet-stream" & vbCrLf & vbCrLf)
         data.Write(content, 0, content.Length)
         write(vbCrLf & "--" & boundary & "--" & vbCrLf)
-        Dim action As String = WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*\baction=""([^""]*)""").Groups(1).Value)
-        Return Request(New Uri(Url, action), data.ToArray(), "multipart/form-data; boundary=" & boundary)
+        Return Request(FormAction(), data.ToArray(), "multipart/form-data; boundary=" & boundary)
+    End Function
+
+    Private Function FormAction() As Uri
+        Return New Uri(Url, WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*\baction=""([^""]*)""").Groups(1).Value))
     End Function
 
     Private Function Request(address As Uri, form As Byte(), Optional formType As String = "application/x-www-form-urlencoded") As Browser

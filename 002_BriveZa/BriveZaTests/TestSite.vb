@@ -100,18 +100,11 @@ Public Module TestSite
         Return found
     End Function
 
-    ''' <summary>The message with each base64 or quoted-printable part decoded in place.</summary>
+    ''' <summary>The message with each base64 part (the attachments) decoded after it.</summary>
     Private Function Decode(message As String) As String
         Dim decoded As New StringBuilder(message)
-        For Each part As Match In Regex.Matches(message, "Content-Transfer-Encoding: (base64|quoted-printable)\r?\n(?:[^\r\n]+\r?\n)*\r?\n(.*?)(?=\r?\n--|\z)", RegexOptions.Singleline Or RegexOptions.IgnoreCase)
-            Dim body As String = part.Groups(2).Value
-            If part.Groups(1).Value.ToLowerInvariant() = "base64" Then
-                Dim bytes As Byte() = Convert.FromBase64String(Regex.Replace(body, "\s", ""))
-                decoded.Append(vbLf).Append(Encoding.UTF8.GetString(bytes))
-            Else
-                Dim text As String = Regex.Replace(body, "=\r?\n", "")
-                decoded.Append(vbLf).Append(Regex.Replace(text, "=([0-9A-F]{2})", Function(m) ChrW(Convert.ToInt32(m.Groups(1).Value, 16)).ToString()))
-            End If
+        For Each part As Match In Regex.Matches(message, "Content-Transfer-Encoding: base64\r?\n(?:[^\r\n]+\r?\n)*\r?\n(.*?)(?=\r?\n--|\z)", RegexOptions.Singleline Or RegexOptions.IgnoreCase)
+            decoded.Append(vbLf).Append(Encoding.UTF8.GetString(Convert.FromBase64String(Regex.Replace(part.Groups(1).Value, "\s", ""))))
         Next
         Return decoded.ToString()
     End Function
