@@ -11,6 +11,18 @@ Public Class ValvesTests
     End Sub
 
     <Fact>
+    Public Sub AnAdministratorOfAClientSeesOnlyThatClientsValves()
+        Dim fixture As New ValveFixture
+        fixture.AddValves()
+        Dim other As New ValveFixture
+        other.AddValves()
+        Dim browser As Browser = SignInNewUser(2, fixture.Client).Open("Valves.aspx")
+        Assert.Equal(200, browser.StatusCode)
+        Assert.Equal("A0 A1 A2 A3 B0 B1 B2 B3", fixture.Shown(browser))
+        Assert.Equal("", other.Shown(browser))
+    End Sub
+
+    <Fact>
     Public Sub FiltersAndStatusButtonsListOnlyTheirValves()
         Dim fixture As New ValveFixture
         fixture.AddValves()
@@ -85,6 +97,24 @@ Public Class ValvesTests
         Assert.Equal("Replaced", updated("Valve_Notes"))
         Assert.Equal(tank, updated("Tank_ID"))
         Assert.Equal(userId, updated("Valve_ModifiedBy"))
+    End Sub
+
+    <Fact>
+    Public Sub TheSiteChosenInThePopupListsItsTanksAndIsStoredWithOne()
+        Dim fixture As New ValveFixture
+        CreateTank(fixture.Client, fixture.SiteA, "A" & fixture.Prefix)
+        Dim tank As Integer = CreateTank(fixture.Client, fixture.SiteB, "B" & fixture.Prefix)
+        Dim browser As Browser = SignInNewUser(2, 0).Open("Valves.aspx?ID=0").SetField("ddClients", fixture.Client.ToString()).PostBack("ddClients")
+        Assert.Matches("<select[^>]*ddSites""[^>]*onchange=", browser.Html)
+
+        browser.SetField("ddSites", fixture.SiteB.ToString()).PostBack("ddSites")
+        Assert.True(PopupShown(browser, "PanelCompanyValve"))
+        Assert.Equal({tank.ToString()}, browser.Options("ddTanks").Select(Function(o) o.Key))
+        Dim reference As String = Unique("C")
+        browser.SetField("txtValve_Reference", reference).SetField("txtValve_CalibrationDate", Date.Today.ToString("yyyy-MM-dd HH:mm:ss")).Click("bttnCompanyValveAction")
+        Dim row As DataRow = Query("SELECT * FROM Valves WHERE Valve_Reference='" & reference & "'").Rows(0)
+        Assert.Equal(fixture.SiteB, row("Site_ID"))
+        Assert.Equal(tank, row("Tank_ID"))
     End Sub
 
     <Fact>

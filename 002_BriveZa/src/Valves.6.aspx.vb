@@ -116,6 +116,10 @@ Partial Public Class Valves
         mpeValve.Show()
     End Sub
 
+    Private Sub ddSites_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ddSites.SelectedIndexChanged
+        mpeValve.Show()
+    End Sub
+
     Private Sub ddClient_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ddClient.SelectedIndexChanged
         ddSite.Items.Clear()
         Dim NI As New ListItem

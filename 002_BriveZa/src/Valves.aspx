@@ -33,7 +33,7 @@
         <table>
             <tr><td><asp:Label ID="Label4" runat="server" Text="Reference:" /></td><td><asp:TextBox ID="txtValve_Reference" runat="server" /></td></tr>
             <tr><td><asp:Label ID="Label7" runat="server" Text="Client:" /></td><td><asp:DropDownList ID="ddClients" runat="server" AutoPostBack="true" /></td></tr>
-            <tr><td><asp:Label ID="Label6" runat="server" Text="Site:" /></td><td><asp:DropDownList ID="ddSites" runat="server" /></td></tr>
+            <tr><td><asp:Label ID="Label6" runat="server" Text="Site:" /></td><td><asp:DropDownList ID="ddSites" runat="server" AutoPostBack="true" /></td></tr>
             <tr><td><asp:Label ID="Label2" runat="server" Text="Tank:" /></td><td>
                 <asp:DropDownList ID="ddTanks" runat="server" DataSourceID="sdsTanks" DataTextField="Tank_Name" DataValueField="Tank_ID" />
                 <%-- The tanks of the site chosen in ddSites, the valve's own tank first so that it stays selected. --%>

@@ -43,6 +43,7 @@ Partial Public Class Valves
                 End If
                 ddClient.Items.Add(item)
             Next
+            If Session("Client_ID") <> 0 Then ddClient_SelectedIndexChanged(ddClient, EventArgs.Empty)
 
             Dim searchGroup As String = Session("Group")
             Dim dt As New DataTable
