@@ -17,7 +17,9 @@ Public Class DashboardTests
         Assert.Equal("A0 A1 A2 A3 B0 B1 B2 B3", other.Shown(staff))
 
         Dim clientUser As Browser = SignInNewUser(1, staffFixture.Client)
-        Assert.Contains("aspNetDisabled", Regex.Match(clientUser.Html, "<select[^>]*ddClient[^>]*>").Value)
+        Dim clientList As Match = Regex.Match(clientUser.Html, "(<select[^>]*ddClient""[^>]*>).*?<option selected=""selected"" value=""(\d+)""", RegexOptions.Singleline)
+        Assert.Contains("disabled=""disabled""", clientList.Groups(1).Value)
+        Assert.Equal(staffFixture.Client.ToString(), clientList.Groups(2).Value)
         Assert.Equal("A0 A1 A2 A3 B0 B1 B2 B3", staffFixture.Shown(clientUser))
         Assert.Equal("", other.Shown(clientUser))
 

@@ -85,7 +85,7 @@ Public Class UsersTests
         Dim client As Integer = CreateClient("U", Unique("Client"))
         Dim browser As Browser = SignInNewUser(1, client).Open("Users.aspx").Click("bttnUsersAdd")
         Assert.Equal(client.ToString(), Regex.Match(browser.Html, "<select[^>]*ddClients[^>]*>.*?<option selected=""selected"" value=""(\d+)""", RegexOptions.Singleline).Groups(1).Value)
-        Assert.Contains("aspNetDisabled", Regex.Match(browser.Html, "<select[^>]*ddClients[^>]*>").Value)
+        Assert.Contains("disabled=""disabled""", Regex.Match(browser.Html, "<select[^>]*ddClients[^>]*>").Value)
     End Sub
 
 End Class

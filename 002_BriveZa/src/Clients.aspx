@@ -4,9 +4,9 @@
     <h2>Clients</h2>
     <p>
         <asp:TextBox ID="txtSearch" runat="server" />
-        <asp:ImageButton ID="bttnClientsSearch" runat="server" ImageUrl="Images/Button.png" AlternateText="Search" />
-        <asp:ImageButton ID="bttnClientsAdd" runat="server" ImageUrl="Images/Button.png" AlternateText="Add client" />
-        <asp:ImageButton ID="bttnClientsExport" runat="server" ImageUrl="Images/Button.png" AlternateText="Export to Excel" />
+        <asp:ImageButton ID="bttnClientsSearch" runat="server" AlternateText="Search" />
+        <asp:ImageButton ID="bttnClientsAdd" runat="server" AlternateText="Add client" />
+        <asp:ImageButton ID="bttnClientsExport" runat="server" AlternateText="Export to Excel" />
     </p>
     <asp:GridView ID="GridViewClients" runat="server" AutoGenerateColumns="true">
         <Columns>

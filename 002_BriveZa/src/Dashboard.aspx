@@ -7,10 +7,10 @@
         Client: <asp:DropDownList ID="ddClient" runat="server" AutoPostBack="true" />
         Site: <asp:DropDownList ID="ddSite" runat="server" />
         <asp:TextBox ID="txtSearch" runat="server" />
-        <asp:ImageButton ID="bttnValvesSearch" runat="server" ImageUrl="Images/Button.png" AlternateText="Search" />
-        <asp:ImageButton ID="bttnValvesAdd" runat="server" ImageUrl="Images/Button.png" AlternateText="Add valve" />
-        <asp:ImageButton ID="bttnValvesExport" runat="server" ImageUrl="Images/Button.png" AlternateText="Export to Excel" />
-        <asp:ImageButton ID="bttnValvesEmail" runat="server" ImageUrl="Images/Button.png" AlternateText="PDF report" />
+        <asp:ImageButton ID="bttnValvesSearch" runat="server" AlternateText="Search" />
+        <asp:ImageButton ID="bttnValvesAdd" runat="server" AlternateText="Add valve" />
+        <asp:ImageButton ID="bttnValvesExport" runat="server" AlternateText="Export to Excel" />
+        <asp:ImageButton ID="bttnValvesEmail" runat="server" AlternateText="PDF report" />
     </p>
     <p>
         <asp:LinkButton ID="bttnShowAll" runat="server" Text="Show all" />

@@ -17,8 +17,8 @@
         <tr><td>Security code:</td><td><cc1:CaptchaControl ID="ccJoin" runat="server" /></td></tr>
         <tr><td>Type the code:</td><td><asp:TextBox ID="txtCaptcha" runat="server" /></td></tr>
         <tr><td></td><td>
-            <asp:ImageButton ID="bttnLogin" runat="server" ImageUrl="Images/Button.png" AlternateText="Sign in" />
-            <asp:ImageButton ID="bttnForgotPassword" runat="server" ImageUrl="Images/Button.png" AlternateText="Forgot password" />
+            <asp:ImageButton ID="bttnLogin" runat="server" AlternateText="Sign in" />
+            <asp:ImageButton ID="bttnForgotPassword" runat="server" AlternateText="Forgot password" />
         </td></tr>
     </table>
     </form>

@@ -16,8 +16,8 @@
         <tr><td>Username:</td><td><asp:TextBox ID="txtUsername" runat="server" /></td></tr>
         <tr><td>E-mail:</td><td><asp:TextBox ID="txtEmail" runat="server" /></td></tr>
         <tr><td></td><td>
-            <asp:ImageButton ID="bttnForgotPassword" runat="server" ImageUrl="Images/Button.png" AlternateText="Send my details" />
-            <asp:ImageButton ID="bttnCancel" runat="server" ImageUrl="Images/Button.png" AlternateText="Cancel" />
+            <asp:ImageButton ID="bttnForgotPassword" runat="server" AlternateText="Send my details" />
+            <asp:ImageButton ID="bttnCancel" runat="server" AlternateText="Cancel" />
         </td></tr>
     </table>
     </form>

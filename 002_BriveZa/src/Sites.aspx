@@ -5,9 +5,9 @@
     <p>
         Client: <asp:DropDownList ID="ddClient" runat="server" />
         <asp:TextBox ID="txtSearch" runat="server" />
-        <asp:ImageButton ID="bttnSitesSearch" runat="server" ImageUrl="Images/Button.png" AlternateText="Search" />
-        <asp:ImageButton ID="bttnSitesAdd" runat="server" ImageUrl="Images/Button.png" AlternateText="Add site" />
-        <asp:ImageButton ID="bttnSitesExport" runat="server" ImageUrl="Images/Button.png" AlternateText="Export to Excel" />
+        <asp:ImageButton ID="bttnSitesSearch" runat="server" AlternateText="Search" />
+        <asp:ImageButton ID="bttnSitesAdd" runat="server" AlternateText="Add site" />
+        <asp:ImageButton ID="bttnSitesExport" runat="server" AlternateText="Export to Excel" />
     </p>
     <asp:GridView ID="GridViewSites" runat="server" AutoGenerateColumns="true">
         <Columns>

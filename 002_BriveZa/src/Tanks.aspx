@@ -5,9 +5,9 @@
     <p>
         Client: <asp:DropDownList ID="ddClient" runat="server" />
         <asp:TextBox ID="txtSearch" runat="server" />
-        <asp:ImageButton ID="bttnTanksSearch" runat="server" ImageUrl="Images/Button.png" AlternateText="Search" />
-        <asp:ImageButton ID="bttnTanksAdd" runat="server" ImageUrl="Images/Button.png" AlternateText="Add tank" />
-        <asp:ImageButton ID="bttnTanksExport" runat="server" ImageUrl="Images/Button.png" AlternateText="Export to Excel" />
+        <asp:ImageButton ID="bttnTanksSearch" runat="server" AlternateText="Search" />
+        <asp:ImageButton ID="bttnTanksAdd" runat="server" AlternateText="Add tank" />
+        <asp:ImageButton ID="bttnTanksExport" runat="server" AlternateText="Export to Excel" />
     </p>
     <asp:GridView ID="GridViewTanks" runat="server" AutoGenerateColumns="true">
         <Columns>

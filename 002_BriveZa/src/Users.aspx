@@ -5,9 +5,9 @@
     <p>
         Client: <asp:DropDownList ID="ddClient" runat="server" />
         <asp:TextBox ID="txtSearch" runat="server" />
-        <asp:ImageButton ID="bttnUsersSearch" runat="server" ImageUrl="Images/Button.png" AlternateText="Search" />
-        <asp:ImageButton ID="bttnUsersAdd" runat="server" ImageUrl="Images/Button.png" AlternateText="Add user" />
-        <asp:ImageButton ID="bttnUsersExport" runat="server" ImageUrl="Images/Button.png" AlternateText="Export to Excel" />
+        <asp:ImageButton ID="bttnUsersSearch" runat="server" AlternateText="Search" />
+        <asp:ImageButton ID="bttnUsersAdd" runat="server" AlternateText="Add user" />
+        <asp:ImageButton ID="bttnUsersExport" runat="server" AlternateText="Export to Excel" />
     </p>
     <asp:GridView ID="GridViewUsers" runat="server" AutoGenerateColumns="true">
         <Columns>
