@@ -36,7 +36,7 @@ echo $! >"$run/fastcgi.pid"
 # sends its weekly reports. It serves the same folder through a link of its own.
 monday=$(( (8 - $(date +%u)) % 7 ))
 ln -sfn "$site" "$run/monday-site"
-LD_PRELOAD=/usr/lib/x86_64-linux-gnu/faketime/libfaketime.so.1 FAKETIME="+${monday}d" FAKETIME_DONT_FAKE_MONOTONIC=1 \
+LD_PRELOAD=/usr/lib/$(uname -m)-linux-gnu/faketime/libfaketime.so.1 FAKETIME="+${monday}d" FAKETIME_DONT_FAKE_MONOTONIC=1 \
 	MONO_IOMAP=all fastcgi-mono-server4 /applications=/:"$run/monday-site"/ /socket=tcp:127.0.0.1:9001 \
 	</dev/null >"$run/monday.log" 2>&1 &
 echo $! >"$run/monday.pid"
