@@ -40,6 +40,8 @@ Public Class SitesTests
     <Fact>
     Public Sub AddEditDeleteAndExportASite()
         Dim client As Integer = CreateClient("S", Unique("Client"))
+        ' The Add popup preselects the first client by name: this one sorts before the client the test chooses.
+        CreateClient("S", Unique("A"))
         Dim managerName As String = Unique("manager")
         Dim manager As Integer = CreateUser(managerName, "pw", 0, client)
         Dim username As String = Unique("admin")

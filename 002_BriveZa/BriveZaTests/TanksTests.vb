@@ -36,6 +36,8 @@ Public Class TanksTests
     <Fact>
     Public Sub AddEditDeleteAndExportATank()
         Dim client As Integer = CreateClient("T", Unique("Client"))
+        ' The Add popup preselects the first client by name: this one sorts before the client the test chooses.
+        CreateClient("T", Unique("A"))
         Dim siteName As String = Unique("Site")
         Dim site As Integer = CreateSite(client, siteName)
         Dim username As String = Unique("admin")
