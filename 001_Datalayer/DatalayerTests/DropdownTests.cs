@@ -51,24 +51,22 @@ namespace DatalayerTests
 		}
 
 		[Fact]
-		public void AddValueAddsAnUnknownValueOnlyToAnEmptyList()
+		public void AddValueAddsAnUnknownValueAndSelectsIt()
 		{
-			// A filled DropDownList reports its first item as selected, so nothing is added there.
-			DropDownList filled = new DropDownList();
-			filled.Items.Add(new ListItem("North", "1"));
-			Dropdown.SetDropDown(ref filled, "East", true);
-			Assert.Equal(new[] { "North" }, Texts(filled));
-
+			// A filled DropDownList reports its first item as selected; the unknown value is still added.
 			DropDownList byText = new DropDownList();
+			byText.Items.Add(new ListItem("North", "1"));
 			Dropdown.SetDropDown(ref byText, "East", true);
 			DropDownList byID = new DropDownList();
+			byID.Items.Add(new ListItem("North", "1"));
 			Dropdown.SetDropDownOnID(ref byID, "7", true);
 			DropDownList notAdded = new DropDownList();
 			Dropdown.SetDropDownOnID(ref notAdded, "7", false);
 
-			Assert.Equal(new[] { "East" }, Texts(byText));
-			Assert.Equal(0, byText.SelectedIndex);
+			Assert.Equal(new[] { "North", "East" }, Texts(byText));
+			Assert.Equal(1, byText.SelectedIndex);
 			Assert.Equal("7", byID.SelectedValue);
+			Assert.Equal(2, byID.Items.Count);
 			Assert.Empty(notAdded.Items);
 		}
 

@@ -106,11 +106,12 @@ namespace Datalayer
 
 		}
 		/// <summary>
-		/// Web version that matches on item text. Adding depends on SelectedIndex still being -1
-		/// after the loop.
+		/// Web version that matches on item text. A DropDownList reports its first item as
+		/// selected, so whether anything matched is kept in found.
 		/// </summary>
 		public static void SetDropDown(ref System.Web.UI.WebControls.DropDownList DropDown,string Value,bool AddValue)
 		{
+			bool found = false;
 
 			// Loop through Dropdown until the value is found then set Index (we cant use SelectedValue
 			// because Value may not be in the DropDown
@@ -122,12 +123,13 @@ namespace Datalayer
 				if (DropDown.Items[i].Text == Value)
 				{
 					DropDown.SelectedIndex = i;
+					found = true;
 				}
 
 			}
 			// Now if AddValue is set to true then if the Value wasnt found in the DropDown then we need to
 			// another one and set it to the Selected Index
-			if (AddValue == true  && DropDown.SelectedIndex == -1)
+			if (AddValue == true  && !found)
 			{
 				DropDown.Items.Add(Value);
 				DropDown.SelectedIndex = DropDown.Items.Count-1;
@@ -141,6 +143,7 @@ namespace Datalayer
 		public static void SetDropDownOnID(ref System.Web.UI.WebControls.DropDownList DropDown,string Value,bool AddValue)
 		{
 			bool addFlag= true;
+			bool found = false;
 
 			// Loop through Dropdown until the value is found then set Index (we cant use SelectedValue
 			// because Value may not be in the DropDown
@@ -151,12 +154,13 @@ namespace Datalayer
 				if (DropDown.Items[i].Value == Value)
 				{
 					DropDown.SelectedIndex = i;
+					found = true;
 				}
 
 			}
 			// Now if AddValue is set to true then if the Value wasnt found in the DropDown then we need to
 			// another one and set it to the Selected Index
-			if (AddValue == addFlag  && DropDown.SelectedIndex == -1)
+			if (AddValue == addFlag  && !found)
 			{
 				DropDown.Items.Add(Value);
 				DropDown.SelectedIndex = DropDown.Items.Count-1;

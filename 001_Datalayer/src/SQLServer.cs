@@ -159,6 +159,8 @@ namespace Datalayer
 							 ParmArray[i].Value = cmd.Parameters[ParmArray[i].ParameterName].Value;
 						}
 					}
+					// Released, so that the caller can pass the same parameters to another call.
+					cmd.Parameters.Clear();
 
 				}
 
@@ -230,6 +232,8 @@ namespace Datalayer
 						ParmArray[i].Value = cmd.Parameters[ParmArray[i].ParameterName].Value;
 					}
 				}
+				// Released, so that the caller can pass the same parameters to another call.
+				cmd.Parameters.Clear();
 
 			}
 
@@ -453,6 +457,8 @@ namespace Datalayer
 							ParmArray[i].Value = cmd.Parameters[ParmArray[i].ParameterName].Value;
 						}
 					}
+					// Released, so that the caller can pass the same parameters to another call.
+					cmd.Parameters.Clear();
 
 				}
 
@@ -516,6 +522,8 @@ namespace Datalayer
 						ParmArray[i].Value = cmd.Parameters[ParmArray[i].ParameterName].Value;
 					}
 				}
+				// Released, so that the caller can pass the same parameters to another call.
+				cmd.Parameters.Clear();
 
 			}
 
@@ -650,6 +658,8 @@ namespace Datalayer
 							ParmArray[i].Value = cmd.Parameters[ParmArray[i].ParameterName].Value;
 						}
 					}
+					// Released, so that the caller can pass the same parameters to another call.
+					cmd.Parameters.Clear();
 
 				}
 
@@ -705,6 +715,8 @@ namespace Datalayer
 						ParmArray[i].Value = cmd.Parameters[ParmArray[i].ParameterName].Value;
 					}
 				}
+				// Released, so that the caller can pass the same parameters to another call.
+				cmd.Parameters.Clear();
 
 			}
 		}
