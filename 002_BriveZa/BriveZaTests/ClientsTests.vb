@@ -80,6 +80,13 @@ Public Class ClientsTests
         Assert.Equal(New Byte() {1, 2, 3, 4}, browser.Open(logo).Body)
         browser.Open("Clients.aspx").PostBack(browser.LinkInRow(">" & name & "<", "bttnClientDetails"))
         Assert.Contains("src=""" & logo & """", browser.Html)
+
+        ' A file that is no image is refused, and the client is not saved without it.
+        Dim refused As String = Unique("Client")
+        browser.Open("Clients.aspx").Click("bttnClientsAdd").SetField("txtClient_Name", refused).ClickWithFile("bttnCompanyClientAction", "FileUpload1", "logo.aspx", Encoding.ASCII.GetBytes("<% %>"))
+        Assert.Equal("Please make sure the logo is a JPG, PNG, GIF or BMP image!", browser.Text("lblMessage"))
+        Assert.True(PopupShown(browser, "PanelCompanyClient"))
+        Assert.Equal(0, Query("SELECT * FROM Clients WHERE Client_Name='" & refused & "'").Rows.Count)
     End Sub
 
 End Class

@@ -25,12 +25,38 @@ Public Class DashboardTests
 
         Dim username As String = Unique("manager")
         Dim managerId As Integer = CreateUser(username, "pw", 0, 0)
-        Dim managed As New ValveFixture(managerId)
+        Dim managed As New ValveFixture
         managed.AddValves()
+        ' The manager's own site sorts after another user's site.
+        Datalayer.SQLServer.ExecuteDDL(Login(), "UPDATE Sites SET User_ID=" & managerId & " WHERE Site_ID=" & managed.SiteB)
         Datalayer.SQLServer.ExecuteDDL(Login(), "UPDATE Users SET Client_ID=" & managed.Client & " WHERE User_ID=" & managerId)
         Dim manager As Browser = SignIn(username, "pw")
-        Assert.Equal("A0 A1 A2 A3", managed.Shown(manager))
+        Assert.Equal("B0 B1 B2 B3", managed.Shown(manager))
         Assert.DoesNotContain(">All Sites<", manager.Html)
+    End Sub
+
+    <Fact>
+    Public Sub ASiteManagerWithNoSiteOfItsOwnSeesNoValves()
+        Dim fixture As New ValveFixture
+        fixture.AddValves()
+        Dim unassigned As Browser = SignInNewUser(0, fixture.Client)
+        Assert.Equal("", fixture.Shown(unassigned))
+        Assert.Equal("", fixture.Shown(unassigned.PostBack("bttnOverdue")))
+
+        Dim clientWithoutSites As Browser = SignInNewUser(0, CreateClient("N", Unique("Client")))
+        Assert.Equal("/Dashboard.aspx", clientWithoutSites.Url.AbsolutePath)
+        Assert.Equal(200, clientWithoutSites.StatusCode)
+        Assert.Equal(200, clientWithoutSites.PostBack("bttnShowAll").StatusCode)
+    End Sub
+
+    <Fact>
+    Public Sub AValveWithNoDatesIsListed()
+        Dim fixture As New ValveFixture
+        Dim id As Integer = CreateValve(fixture.Client, fixture.SiteA, fixture.Prefix & "A1", 1)
+        Datalayer.SQLServer.ExecuteDDL(Login(), "UPDATE Valves SET Valve_CalibrationDate=NULL, Valve_DueDate=NULL WHERE Valve_ID=" & id)
+        Dim browser As Browser = SignInNewUser(2, 0)
+        Assert.Equal("A1", fixture.Shown(browser))
+        Assert.Equal("A1", fixture.Shown(browser.Open("Valves.aspx")))
     End Sub
 
     <Fact>
@@ -134,6 +160,12 @@ Public Class DashboardTests
         Assert.Contains("ReportACMESiteManager", pdf)
         Assert.Contains(fixture.Prefix & "A3", pdf)
         Assert.DoesNotContain(fixture.Prefix & "B3", pdf)
+
+        ' A client with no report definition of its own gets the failure shown.
+        Dim unknown As Integer = CreateClient("NODEFINITION", Unique("Client"))
+        browser.Open("Dashboard.aspx").SetField("ddClient", unknown.ToString()).PostBack("ddClient").Click("bttnValvesEmail")
+        Assert.StartsWith("text/html", browser.ContentType)
+        Assert.Contains("ReportClientNODEFINITION.rdlc", browser.Text("lblMessage"))
     End Sub
 
 End Class

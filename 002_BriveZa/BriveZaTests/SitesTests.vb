@@ -68,11 +68,16 @@ Public Class SitesTests
         Assert.Equal(userId, row("Site_ModifiedBy"))
         Assert.InRange(CDate(row("Site_CreatedDate")), Date.Now.AddMinutes(-5), Date.Now.AddMinutes(5))
 
+        ' The edit keeps a manager who is not the first user listed.
+        managerName = Unique("manager")
+        manager = CreateUser(managerName, "pw", 0, client)
+        Datalayer.SQLServer.ExecuteDDL(Login(), "UPDATE Sites SET User_ID=" & manager & " WHERE Site_Name='" & name & "'")
         browser.Open("Sites.aspx").PostBack(browser.LinkInRow(">" & name & "<", "bttnSiteDetails"))
         Assert.True(PopupShown(browser, "PanelCompanySite"))
         Assert.Equal("R1", browser.Value("txtSite_Reference"))
         browser.SetField("txtSite_Notes", "Gate code 42").Click("bttnCompanySiteAction")
         Assert.Equal("Gate code 42", Scalar("SELECT Site_Notes FROM Sites WHERE Site_Name='" & name & "'"))
+        Assert.Equal(manager, Scalar("SELECT User_ID FROM Sites WHERE Site_Name='" & name & "'"))
 
         browser.Open("Sites.aspx").PostBack(browser.LinkInRow(">" & name & "<", "bttnSiteDetails")).Click("bttnCompanySiteDelete")
         Assert.DoesNotContain(">" & name & "<", browser.Html)

@@ -64,6 +64,10 @@ Public Class TanksTests
         Assert.Equal(userId, row("Tank_ModifiedBy"))
         Assert.InRange(CDate(row("Tank_CreatedDate")), Date.Now.AddMinutes(-5), Date.Now.AddMinutes(5))
 
+        ' The edit keeps a site that is not the first listed.
+        siteName = Unique("Site")
+        site = CreateSite(client, siteName)
+        Datalayer.SQLServer.ExecuteDDL(Login(), "UPDATE Tanks SET Site_ID=" & site & " WHERE Tank_Name='" & name & "'")
         browser.Open("Tanks.aspx").PostBack(browser.LinkInRow(">" & name & "<", "bttnTankDetails"))
         Assert.True(PopupShown(browser, "PanelCompanyTank"))
         Assert.Equal("R1", browser.Value("txtTank_Reference"))

@@ -120,9 +120,9 @@ Public Class ValveFixture
     Public SiteB As Integer
     Public Prefix As String = Unique("V")
 
-    Public Sub New(Optional siteManager As Integer = 0)
+    Public Sub New()
         Client = CreateClient("ACME", ClientName)
-        SiteA = CreateSite(Client, SiteAName, siteManager)
+        SiteA = CreateSite(Client, SiteAName)
         SiteB = CreateSite(Client, "Z" & SiteAName, 0)
     End Sub
 

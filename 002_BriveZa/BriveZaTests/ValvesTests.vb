@@ -118,7 +118,7 @@ Public Class ValvesTests
     End Sub
 
     <Fact>
-    Public Sub ABadSizeOrNoCalibrationDateKeepsThePopupOpen()
+    Public Sub ABadSizeOrCalibrationDateKeepsThePopupOpen()
         Dim fixture As New ValveFixture
         Dim tank As Integer = CreateTank(fixture.Client, fixture.SiteA, "T" & fixture.Prefix)
         Dim browser As Browser = SignInNewUser(2, 0)
@@ -127,9 +127,11 @@ Public Class ValvesTests
         CreateThroughThePopup(browser, fixture, tank, reference, "2024-01-01 00:00:00", "big")
         Assert.Equal("Please make sure size is a valid numeric number!", browser.Text("lblMessage"))
         Assert.True(PopupShown(browser, "PanelCompanyValve"))
-        CreateThroughThePopup(browser, fixture, tank, reference, "")
-        Assert.Equal("Please make sure you selected a valid Calibration Date!", browser.Text("lblMessage"))
-        Assert.True(PopupShown(browser, "PanelCompanyValve"))
+        For Each calibrated As String In {"", "not a date"}
+            CreateThroughThePopup(browser, fixture, tank, reference, calibrated)
+            Assert.Equal("Please make sure you selected a valid Calibration Date!", browser.Text("lblMessage"))
+            Assert.True(PopupShown(browser, "PanelCompanyValve"))
+        Next
         Assert.Equal(0, Query("SELECT * FROM Valves WHERE Valve_Reference='" & reference & "'").Rows.Count)
     End Sub
 

@@ -129,10 +129,12 @@ Public Class Clients
             Dim fileName As String = ""
 
             Try
-                If FileUpload1.PostedFile.FileName = "" Then
+                If FileUpload1.PostedFile Is Nothing OrElse FileUpload1.PostedFile.FileName = "" Then
                 Else
                     Dim fn As String = FileUpload1.FileName
-                    Dim ex As String = fn.Substring(fn.LastIndexOf("."), (fn.Length - fn.LastIndexOf(".")))
+                    Dim ex As String = System.IO.Path.GetExtension(fn)
+                    ' The logo is served from Files, so only an image extension is kept.
+                    If Array.IndexOf({".jpg", ".jpeg", ".png", ".gif", ".bmp"}, ex.ToLower()) < 0 Then Throw New ArgumentException("Please make sure the logo is a JPG, PNG, GIF or BMP image!")
                     Dim path As String = Server.MapPath("Files\")
                     Dim newFn As String = Guid.NewGuid().ToString
 
@@ -153,7 +155,9 @@ Public Class Clients
 
                 End If
             Catch ex As Exception
-
+                lblMessage.Text = ex.Message
+                mpeClient.Show()
+                Exit Sub
             End Try
 
             If bttnCompanyClientAction.Text = "Update" Then
@@ -290,7 +294,7 @@ Public Class Clients
         Response.AddHeader("content-disposition", "attachment;filename=Clients.xls")
         Response.Charset = ""
         Response.Cache.SetCacheability(HttpCacheability.NoCache)
-        Response.ContentType = "application/vnd.word"
+        Response.ContentType = "application/vnd.ms-excel"
         Dim stringWrite As New StringWriter()
         Dim htmlWrite As New HtmlTextWriter(stringWrite)
         Dim dg As New DataTable

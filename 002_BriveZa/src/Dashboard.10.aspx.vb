@@ -67,7 +67,7 @@ Partial Public Class Dashboard
 
             Else
                 'Clients
-                If ddSite.SelectedItem.Value = 0 Then
+                If ddSite.SelectedValue = "0" Then
                     'Site
                     If ValveStatus = "-1" Then
                         DTValves = Datalayer.SQLServer.ExecuteDataSet(BriveZa.ModMain.GetDBSettings(), "SELECT *,Valve_Reference as Client_Name, Valve_Reference as Site_Name, Valve_Reference as Tank_Name FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CLng(ddClient.SelectedItem.Value) & " Order By " & cSort & " " & cSortDirection & " ", "Valves")
@@ -84,9 +84,9 @@ Partial Public Class Dashboard
                 Else
                     'Tank
                     If ValveStatus = "-1" Then
-                        DTValves = Datalayer.SQLServer.ExecuteDataSet(BriveZa.ModMain.GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CLng(ddClient.SelectedItem.Value) & " AND Site_ID=" & CLng(ddSite.SelectedItem.Value) & " Order By " & cSort & " " & cSortDirection & " ", "Valves")
+                        DTValves = Datalayer.SQLServer.ExecuteDataSet(BriveZa.ModMain.GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CLng(ddClient.SelectedItem.Value) & " AND Site_ID=" & Val(ddSite.SelectedValue) & " Order By " & cSort & " " & cSortDirection & " ", "Valves")
                     Else
-                        DTValves = Datalayer.SQLServer.ExecuteDataSet(BriveZa.ModMain.GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CLng(ddClient.SelectedItem.Value) & " AND Site_ID=" & CLng(ddSite.SelectedItem.Value) & " AND Valve_Status=" & ValveStatus & " Order By " & cSort & " " & cSortDirection & " ", "Valves")
+                        DTValves = Datalayer.SQLServer.ExecuteDataSet(BriveZa.ModMain.GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CLng(ddClient.SelectedItem.Value) & " AND Site_ID=" & Val(ddSite.SelectedValue) & " AND Valve_Status=" & ValveStatus & " Order By " & cSort & " " & cSortDirection & " ", "Valves")
                     End If
 
                     ReportPath = "Report" & DT.Tables(0)(0).Item("Client_Reference").ToUpper & "SiteManager.rdlc"
@@ -125,10 +125,11 @@ Partial Public Class Dashboard
                 Response.Flush()
                 Response.End()
             Catch ex As Exception
-
+                lblMessage.Text = ex.Message
             End Try
 
         Catch ex As Exception
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 

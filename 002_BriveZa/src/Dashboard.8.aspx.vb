@@ -60,7 +60,7 @@ Partial Public Class Dashboard
                 oDT = SQLServer.ExecuteDataTable(GetDBSettings, lQueryString)
             End If
 
-        ElseIf ddSite.SelectedItem.Value = 0 Then
+        ElseIf ddSite.SelectedValue = "0" Then
             If Selected_Status = "-1" Then
                 'LOADS UP THE VALVES FOR ALL OF A CLIENTS SITES
                 lQueryString = "SELECT Valve_ID,Valve_Reference,Client_ID,Site_ID,Tank_ID,Valve_Size,Valve_Model,Valve_Type,Valve_Description,Valve_TankNumber,Valve_Status"
@@ -116,7 +116,7 @@ Partial Public Class Dashboard
                 lQueryString += " OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%'"
                 lQueryString += " OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' )"
                 lQueryString += " AND Client_ID=" & ddClient.SelectedItem.Value
-                lQueryString += " AND Site_ID=" & ddSite.SelectedItem.Value
+                lQueryString += " AND Site_ID=" & Val(ddSite.SelectedValue)
                 lQueryString += " Order By " & oSort & " " & oDirection & " "
                 oDT = SQLServer.ExecuteDataTable(GetDBSettings, lQueryString)
             Else
@@ -135,7 +135,7 @@ Partial Public Class Dashboard
                 lQueryString += " OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%'"
                 lQueryString += " OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' )"
                 lQueryString += " AND Client_ID=" & ddClient.SelectedItem.Value
-                lQueryString += " AND Site_ID=" & ddSite.SelectedItem.Value
+                lQueryString += " AND Site_ID=" & Val(ddSite.SelectedValue)
                 lQueryString += " AND Valve_Status=" & Selected_Status
                 lQueryString += " Order By " & oSort & " " & oDirection & " "
                 oDT = SQLServer.ExecuteDataTable(GetDBSettings, lQueryString)

@@ -250,11 +250,11 @@ Partial Public Class Dashboard
             ' red.
             e.Row.Cells(12).Text = ""
 
-            ' CDate parses with the current culture and throws on text that is not a date, such as
-            ' an empty cell. The output pattern comes from the DateFormat app setting. If that
-            ' setting is missing, ToString falls back to the general date format.
-            e.Row.Cells(13).Text = CDate(e.Row.Cells(13).Text).ToString(ConfigurationManager.AppSettings("DateFormat"))
-            e.Row.Cells(15).Text = CDate(e.Row.Cells(15).Text).ToString(ConfigurationManager.AppSettings("DateFormat"))
+            ' CDate parses with the current culture; a cell that holds no date, such as a valve's
+            ' missing date, is left as it is. The output pattern comes from the DateFormat app
+            ' setting. If that setting is missing, ToString falls back to the general date format.
+            If IsDate(e.Row.Cells(13).Text) Then e.Row.Cells(13).Text = CDate(e.Row.Cells(13).Text).ToString(ConfigurationManager.AppSettings("DateFormat"))
+            If IsDate(e.Row.Cells(15).Text) Then e.Row.Cells(15).Text = CDate(e.Row.Cells(15).Text).ToString(ConfigurationManager.AppSettings("DateFormat"))
 
             'Columns Alignment
             e.Row.Cells(3).HorizontalAlign = HorizontalAlign.Center

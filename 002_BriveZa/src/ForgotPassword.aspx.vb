@@ -47,36 +47,34 @@ Public Class ForgotPassword
 
 
                 Try
-                    Dim mailMessage As New System.Net.Mail.MailMessage()
-                    Dim SMTP As New System.Net.Mail.SmtpClient
-                    Dim NetworkCredential As New System.Net.NetworkCredential(GetSMTPUserName, GetSMTPPassWord)
-                    Dim MailAddress As New System.Net.Mail.MailAddress(Trim(GetSystemMail))
-                    ' Specify the "From" property of the System.Net.Mail.MailMessage object
-                    mailMessage.From = MailAddress
-                    ' Add recipients
-                    Dim Recipients() As String = strEmail.Split(";"c)
-                    For Each myRecipient As String In Recipients
-                        If Not String.IsNullOrEmpty(Trim(myRecipient.Replace(";", ""))) Then mailMessage.To.Add(Trim(myRecipient.Replace(";", "")))
-                    Next
-                    ' Specify the "Subject" and "Body" properties of the System.Net.Mail.MailMessage object
-                    mailMessage.Subject = ConfigurationManager.AppSettings.Item("WebsiteDisplayName") + " " + "Forgot Password"
-                    mailMessage.Body = (sBody)
-                    mailMessage.IsBodyHtml = True
-                    ' Specify the SMTP host
-                    SMTP.Host = GetSMTPServer
-                    SMTP.Port = CInt(GetSMTPPort)
-                    SMTP.EnableSsl = True
-                    SMTP.UseDefaultCredentials = False
-                    SMTP.Credentials = NetworkCredential
-                    SMTP.DeliveryMethod = SmtpDeliveryMethod.Network
-                    ' Call the Send method on the System.Net.Mail.SmtpClient object
-                    SMTP.Send(mailMessage)
+                    Using mailMessage As New System.Net.Mail.MailMessage(), SMTP As New System.Net.Mail.SmtpClient
+                        Dim NetworkCredential As New System.Net.NetworkCredential(GetSMTPUserName, GetSMTPPassWord)
+                        Dim MailAddress As New System.Net.Mail.MailAddress(Trim(GetSystemMail))
+                        ' Specify the "From" property of the System.Net.Mail.MailMessage object
+                        mailMessage.From = MailAddress
+                        ' Add recipients
+                        Dim Recipients() As String = strEmail.Split(";"c)
+                        For Each myRecipient As String In Recipients
+                            If Not String.IsNullOrEmpty(Trim(myRecipient.Replace(";", ""))) Then mailMessage.To.Add(Trim(myRecipient.Replace(";", "")))
+                        Next
+                        ' Specify the "Subject" and "Body" properties of the System.Net.Mail.MailMessage object
+                        mailMessage.Subject = ConfigurationManager.AppSettings.Item("WebsiteDisplayName") + " " + "Forgot Password"
+                        mailMessage.Body = (sBody)
+                        mailMessage.IsBodyHtml = True
+                        ' Specify the SMTP host
+                        SMTP.Host = GetSMTPServer
+                        SMTP.Port = CInt(GetSMTPPort)
+                        SMTP.EnableSsl = True
+                        SMTP.UseDefaultCredentials = False
+                        SMTP.Credentials = NetworkCredential
+                        SMTP.DeliveryMethod = SmtpDeliveryMethod.Network
+                        ' Call the Send method on the System.Net.Mail.SmtpClient object
+                        SMTP.Send(mailMessage)
 
 
 
-                    Response.Redirect("Default.aspx?From=ForgotPassword")
-
-
+                        Response.Redirect("Default.aspx?From=ForgotPassword")
+                    End Using
                 Catch ex As Exception
                     lblMessage.Text = ex.Message
                 End Try
@@ -116,38 +114,36 @@ Public Class ForgotPassword
 
 
                     Try
-                        Dim mailMessage As New System.Net.Mail.MailMessage()
-                        Dim SMTP As New System.Net.Mail.SmtpClient
-                        Dim NetworkCredential As New System.Net.NetworkCredential(GetSMTPUserName, GetSMTPPassWord)
-                        Dim MailAddress As New System.Net.Mail.MailAddress(Trim(GetSystemMail))
-                        ' Specify the "From" property of the System.Net.Mail.MailMessage object
-                        mailMessage.From = MailAddress
-                        ' Add recipients
-                        Dim Recipients() As String = strEmail.Split(";"c)
-                        For Each myRecipient As String In Recipients
-                            If Not String.IsNullOrEmpty(Trim(myRecipient.Replace(";", ""))) Then mailMessage.To.Add(Trim(myRecipient.Replace(";", "")))
-                        Next
-                        ' Specify the "Subject" and "Body" properties of the System.Net.Mail.MailMessage object
-                        mailMessage.Subject = ConfigurationManager.AppSettings.Item("WebsiteDisplayName") + " " + "Forgot Password"
-                        mailMessage.Body = (sBody)
-                        mailMessage.IsBodyHtml = True
-                        ' Specify the SMTP host
-                        SMTP.Host = GetSMTPServer
-                        SMTP.Port = CInt(GetSMTPPort)
-                        SMTP.EnableSsl = True
-                        SMTP.UseDefaultCredentials = False
-                        SMTP.Credentials = NetworkCredential
-                        SMTP.DeliveryMethod = SmtpDeliveryMethod.Network
-                        ' Call the Send method on the System.Net.Mail.SmtpClient object
-                        SMTP.Send(mailMessage)
-
-                        Response.Redirect("Default.aspx?From=ForgotPassword")
-
-
+                        Using mailMessage As New System.Net.Mail.MailMessage(), SMTP As New System.Net.Mail.SmtpClient
+                            Dim NetworkCredential As New System.Net.NetworkCredential(GetSMTPUserName, GetSMTPPassWord)
+                            Dim MailAddress As New System.Net.Mail.MailAddress(Trim(GetSystemMail))
+                            ' Specify the "From" property of the System.Net.Mail.MailMessage object
+                            mailMessage.From = MailAddress
+                            ' Add recipients
+                            Dim Recipients() As String = strEmail.Split(";"c)
+                            For Each myRecipient As String In Recipients
+                                If Not String.IsNullOrEmpty(Trim(myRecipient.Replace(";", ""))) Then mailMessage.To.Add(Trim(myRecipient.Replace(";", "")))
+                            Next
+                            ' Specify the "Subject" and "Body" properties of the System.Net.Mail.MailMessage object
+                            mailMessage.Subject = ConfigurationManager.AppSettings.Item("WebsiteDisplayName") + " " + "Forgot Password"
+                            mailMessage.Body = (sBody)
+                            mailMessage.IsBodyHtml = True
+                            ' Specify the SMTP host
+                            SMTP.Host = GetSMTPServer
+                            SMTP.Port = CInt(GetSMTPPort)
+                            SMTP.EnableSsl = True
+                            SMTP.UseDefaultCredentials = False
+                            SMTP.Credentials = NetworkCredential
+                            SMTP.DeliveryMethod = SmtpDeliveryMethod.Network
+                            ' Call the Send method on the System.Net.Mail.SmtpClient object
+                            SMTP.Send(mailMessage)
+                        End Using
                     Catch ex As Exception
                         lblMessage.Text = ex.Message
                     End Try
                 Next
+                ' Every account with that address gets its mail before the redirect.
+                If lblMessage.Text = "" Then Response.Redirect("Default.aspx?From=ForgotPassword")
             Else
                 lblMessage.Text = "The Email is invalid!"
             End If

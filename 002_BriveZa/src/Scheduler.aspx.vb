@@ -28,8 +28,11 @@ Public Class Scheduler
         While ValveCount < dtValves.Rows.Count
 
             ' The due date is read as a string and converted implicitly to Date, so the text must
-            ' parse under the current culture. A value that does not parse throws here, outside
-            ' any Try, and ends the page. Valves before it keep their new values.
+            ' parse under the current culture. A valve with no due date keeps its status.
+            If Not IsDate(Datalayer.SQLServer.GetString(dtValves.Rows(ValveCount), "Valve_DueDate")) Then
+                ValveCount = ValveCount + 1
+                Continue While
+            End If
             Dim dtDueDate As Date = Datalayer.SQLServer.GetString(dtValves.Rows(ValveCount), "Valve_DueDate")
             Dim DaysOverdue As Integer = 0
             Dim StatusCode As Integer = 0
@@ -103,7 +106,7 @@ Public Class Scheduler
                 Try
                     dsSites = Datalayer.SQLServer.ExecuteDataSet(GetDBSettings, "SELECT * FROM Sites WHERE Site_ID=" & 0 & " ", "Sites")
                 Catch ex As Exception
-                    dsSites = Datalayer.SQLServer.ExecuteDataSet(GetDBSettings, "SELECT * FROM Sites WHERE Client_ID=" & 0 & " ", "Sites")
+                    dsSites = Datalayer.SQLServer.ExecuteDataSet(GetDBSettings, "SELECT * FROM Sites WHERE Site_ID=" & 0 & " ", "Sites")
                 End Try
                 dsTanks = Datalayer.SQLServer.ExecuteDataSet(GetDBSettings, "SELECT * FROM Tanks WHERE Client_ID=" & 0 & " AND Deleted=0 ", "Tanks")
                 dsUsers = Datalayer.SQLServer.ExecuteDataSet(GetDBSettings, "SELECT * FROM Users WHERE User_ID=" & 0 & " ", "Users")
@@ -223,46 +226,47 @@ Public Class Scheduler
                         MailBody = MailBody + "</table>"
                         'SEND THE EMAIL
                         Try
-                            Dim Mail As New MailMessage
-                            Dim SmtpMail As New SmtpClient
-                            Dim basicAuthenticationInfo As New NetworkCredential(GetSMTPUserName, GetSMTPPassWord)
-                            ' Trim turns a missing SystemMail into an empty string, which
-                            ' MailAddress rejects, and that ends as an email failure.
-                            Dim FromAddress As New MailAddress(Trim(GetSystemMail), "GARRITIX Valve Calibration")
+                            Using Mail As New MailMessage
+                                Dim SmtpMail As New SmtpClient
+                                Dim basicAuthenticationInfo As New NetworkCredential(GetSMTPUserName, GetSMTPPassWord)
+                                ' Trim turns a missing SystemMail into an empty string, which
+                                ' MailAddress rejects, and that ends as an email failure.
+                                Dim FromAddress As New MailAddress(Trim(GetSystemMail), "GARRITIX Valve Calibration")
 
-                            Mail.From = FromAddress
+                                Mail.From = FromAddress
 
-                            ' GARRITIXValveAdminMail holds addresses separated by ';'. Blank
-                            ' entries, such as one after a trailing ';', are skipped. An address
-                            ' that is not well formed throws from To.Add, and no mail is sent.
-                            Dim AdminMails As String = ConfigurationManager.AppSettings("GARRITIXValveAdminMail")
-                            Dim AdminString() As String = AdminMails.Split(";")
-                            For Each Email In AdminString
-                                If (Not String.IsNullOrEmpty(Trim(Email.Replace(";", "")))) Then
-                                    Mail.To.Add(Trim(Email.Replace(";", "")))
-                                End If
-                            Next
+                                ' GARRITIXValveAdminMail holds addresses separated by ';'. Blank
+                                ' entries, such as one after a trailing ';', are skipped. An address
+                                ' that is not well formed throws from To.Add, and no mail is sent.
+                                Dim AdminMails As String = ConfigurationManager.AppSettings("GARRITIXValveAdminMail")
+                                Dim AdminString() As String = AdminMails.Split(";")
+                                For Each Email In AdminString
+                                    If (Not String.IsNullOrEmpty(Trim(Email.Replace(";", "")))) Then
+                                        Mail.To.Add(Trim(Email.Replace(";", "")))
+                                    End If
+                                Next
 
 
-                            Dim attachment As Attachment
-                            attachment = New Attachment(fullName)
-                            Mail.Attachments.Add(attachment)
-                            Mail.Subject = "GARRITIX Valve Calibration Report"
-                            Mail.Body = MailBody
-                            Mail.IsBodyHtml = True
+                                Dim attachment As Attachment
+                                attachment = New Attachment(fullName)
+                                Mail.Attachments.Add(attachment)
+                                Mail.Subject = "GARRITIX Valve Calibration Report"
+                                Mail.Body = MailBody
+                                Mail.IsBodyHtml = True
 
-                            SmtpMail.Host = GetSMTPServer()
-                            ' A non-numeric SMTPPort makes CInt throw. Like every error in this
-                            ' Try, it is reported as an email failure.
-                            SmtpMail.Port = CInt(GetSMTPPort())
-                            SmtpMail.EnableSsl = True
-                            SmtpMail.UseDefaultCredentials = False
-                            SmtpMail.Credentials = basicAuthenticationInfo
-                            SmtpMail.DeliveryMethod = SmtpDeliveryMethod.Network
+                                SmtpMail.Host = GetSMTPServer()
+                                ' A non-numeric SMTPPort makes CInt throw. Like every error in this
+                                ' Try, it is reported as an email failure.
+                                SmtpMail.Port = CInt(GetSMTPPort())
+                                SmtpMail.EnableSsl = True
+                                SmtpMail.UseDefaultCredentials = False
+                                SmtpMail.Credentials = basicAuthenticationInfo
+                                SmtpMail.DeliveryMethod = SmtpDeliveryMethod.Network
 
-                            ' Send throws when no recipient was added, so an empty address list
-                            ' also ends as an email failure.
-                            SmtpMail.Send(Mail)
+                                ' Send throws when no recipient was added, so an empty address list
+                                ' also ends as an email failure.
+                                SmtpMail.Send(Mail)
+                            End Using
                         Catch ex As Exception
                             ' Each handler overwrites lblMessage, so after the run only the last
                             ' failure is shown.
@@ -408,39 +412,40 @@ Public Class Scheduler
                             MailBody = MailBody + "</table>"
                             'SEND THE EMAIL
                             Try
-                                Dim Mail As New MailMessage
-                                Dim SmtpMail As New SmtpClient
-                                Dim basicAuthenticationInfo As New NetworkCredential(GetSMTPUserName, GetSMTPPassWord)
-                                Dim FromAddress As New MailAddress(Trim(GetSystemMail), "GARRITIX " & dsClients.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Client_Name").ToString() & " Valve Calibration")
+                                Using Mail As New MailMessage
+                                    Dim SmtpMail As New SmtpClient
+                                    Dim basicAuthenticationInfo As New NetworkCredential(GetSMTPUserName, GetSMTPPassWord)
+                                    Dim FromAddress As New MailAddress(Trim(GetSystemMail), "GARRITIX " & dsClients.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Client_Name").ToString() & " Valve Calibration")
 
-                                Mail.From = FromAddress
+                                    Mail.From = FromAddress
 
-                                ' Client_ContactEmail may hold several addresses separated by ';'.
-                                ' Blank entries are skipped, as in the admin report.
-                                Dim ClientMails As String = Datalayer.SQLServer.GetString(dtClients.Rows(CurrentCounter), "Client_ContactEmail")
-                                Dim ClientString() As String = ClientMails.Split(";")
-                                For Each Email In ClientString
-                                    If (Not String.IsNullOrEmpty(Trim(Email.Replace(";", "")))) Then
-                                        Mail.To.Add(Trim(Email.Replace(";", "")))
-                                    End If
-                                Next
+                                    ' Client_ContactEmail may hold several addresses separated by ';'.
+                                    ' Blank entries are skipped, as in the admin report.
+                                    Dim ClientMails As String = Datalayer.SQLServer.GetString(dtClients.Rows(CurrentCounter), "Client_ContactEmail")
+                                    Dim ClientString() As String = ClientMails.Split(";")
+                                    For Each Email In ClientString
+                                        If (Not String.IsNullOrEmpty(Trim(Email.Replace(";", "")))) Then
+                                            Mail.To.Add(Trim(Email.Replace(";", "")))
+                                        End If
+                                    Next
 
 
-                                Dim attachment As Attachment
-                                attachment = New Attachment(fullName)
-                                Mail.Attachments.Add(attachment)
-                                Mail.Subject = "GARRITIX " & dsClients.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Client_Name").ToString() & " Valve Calibration Report"
-                                Mail.Body = MailBody
-                                Mail.IsBodyHtml = True
+                                    Dim attachment As Attachment
+                                    attachment = New Attachment(fullName)
+                                    Mail.Attachments.Add(attachment)
+                                    Mail.Subject = "GARRITIX " & dsClients.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Client_Name").ToString() & " Valve Calibration Report"
+                                    Mail.Body = MailBody
+                                    Mail.IsBodyHtml = True
 
-                                SmtpMail.Host = GetSMTPServer()
-                                SmtpMail.Port = CInt(GetSMTPPort())
-                                SmtpMail.EnableSsl = True
-                                SmtpMail.UseDefaultCredentials = False
-                                SmtpMail.Credentials = basicAuthenticationInfo
-                                SmtpMail.DeliveryMethod = SmtpDeliveryMethod.Network
+                                    SmtpMail.Host = GetSMTPServer()
+                                    SmtpMail.Port = CInt(GetSMTPPort())
+                                    SmtpMail.EnableSsl = True
+                                    SmtpMail.UseDefaultCredentials = False
+                                    SmtpMail.Credentials = basicAuthenticationInfo
+                                    SmtpMail.DeliveryMethod = SmtpDeliveryMethod.Network
 
-                                SmtpMail.Send(Mail)
+                                    SmtpMail.Send(Mail)
+                                End Using
                             Catch ex As Exception
                                 lblMessage.Text = ex.Message & " - Client Email Failure"
                             End Try
@@ -578,51 +583,52 @@ Public Class Scheduler
                                 MailBody = MailBody + "</table>"
                                 'SEND THE EMAIL
                                 Try
-                                    Dim Mail As New MailMessage
-                                    Dim SmtpMail As New SmtpClient
-                                    Dim basicAuthenticationInfo As New NetworkCredential(GetSMTPUserName, GetSMTPPassWord)
-                                    Dim FromAddress As New MailAddress(Trim(GetSystemMail), "GARRITIX " & dsClients.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Client_Name").ToString() & " " & dsSites.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Site_Name").ToString() & " Valve Calibration")
+                                    Using Mail As New MailMessage
+                                        Dim SmtpMail As New SmtpClient
+                                        Dim basicAuthenticationInfo As New NetworkCredential(GetSMTPUserName, GetSMTPPassWord)
+                                        Dim FromAddress As New MailAddress(Trim(GetSystemMail), "GARRITIX " & dsClients.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Client_Name").ToString() & " " & dsSites.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Site_Name").ToString() & " Valve Calibration")
 
-                                    Mail.From = FromAddress
+                                        Mail.From = FromAddress
 
-                                    Dim SiteMails As String = ""
-                                    ' The site report goes to the site's user when User_ID is set
-                                    ' and GetUserEmail returns an address. Otherwise it goes to
-                                    ' the client's contact addresses.
-                                    If (Datalayer.SQLServer.GetInteger(dtSites.Rows(CurrentSiteCounter), "User_ID") = 0) Then
-                                        SiteMails = Datalayer.SQLServer.GetString(dtClients.Rows(CurrentCounter), "Client_ContactEmail")
-                                    Else
-                                        SiteMails = GetUserEmail(Datalayer.SQLServer.GetInteger(dtSites.Rows(CurrentSiteCounter), "User_ID"))
-                                    End If
-                                    ' VB's = treats Nothing as equal to "", so a Nothing result
-                                    ' from GetUserEmail also falls back to the client contact
-                                    ' addresses.
-                                    If (SiteMails = "") Then
-                                        SiteMails = Datalayer.SQLServer.GetString(dtClients.Rows(CurrentCounter), "Client_ContactEmail")
-                                    End If
-                                    Dim SiteString() As String = SiteMails.Split(";")
-                                    For Each Email In SiteString
-                                        If (Not String.IsNullOrEmpty(Trim(Email.Replace(";", "")))) Then
-                                            Mail.To.Add(Trim(Email.Replace(";", "")))
+                                        Dim SiteMails As String = ""
+                                        ' The site report goes to the site's user when User_ID is set
+                                        ' and GetUserEmail returns an address. Otherwise it goes to
+                                        ' the client's contact addresses.
+                                        If (Datalayer.SQLServer.GetInteger(dtSites.Rows(CurrentSiteCounter), "User_ID") = 0) Then
+                                            SiteMails = Datalayer.SQLServer.GetString(dtClients.Rows(CurrentCounter), "Client_ContactEmail")
+                                        Else
+                                            SiteMails = GetUserEmail(Datalayer.SQLServer.GetInteger(dtSites.Rows(CurrentSiteCounter), "User_ID"))
                                         End If
-                                    Next
+                                        ' VB's = treats Nothing as equal to "", so a Nothing result
+                                        ' from GetUserEmail also falls back to the client contact
+                                        ' addresses.
+                                        If (SiteMails = "") Then
+                                            SiteMails = Datalayer.SQLServer.GetString(dtClients.Rows(CurrentCounter), "Client_ContactEmail")
+                                        End If
+                                        Dim SiteString() As String = SiteMails.Split(";")
+                                        For Each Email In SiteString
+                                            If (Not String.IsNullOrEmpty(Trim(Email.Replace(";", "")))) Then
+                                                Mail.To.Add(Trim(Email.Replace(";", "")))
+                                            End If
+                                        Next
 
 
-                                    Dim attachment As Attachment
-                                    attachment = New Attachment(fullName)
-                                    Mail.Attachments.Add(attachment)
-                                    Mail.Subject = "GARRITIX " & dsClients.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Client_Name").ToString() & " " & dsSites.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Site_Name").ToString() & " Valve Calibration Report"
-                                    Mail.Body = MailBody
-                                    Mail.IsBodyHtml = True
+                                        Dim attachment As Attachment
+                                        attachment = New Attachment(fullName)
+                                        Mail.Attachments.Add(attachment)
+                                        Mail.Subject = "GARRITIX " & dsClients.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Client_Name").ToString() & " " & dsSites.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Site_Name").ToString() & " Valve Calibration Report"
+                                        Mail.Body = MailBody
+                                        Mail.IsBodyHtml = True
 
-                                    SmtpMail.Host = GetSMTPServer()
-                                    SmtpMail.Port = CInt(GetSMTPPort())
-                                    SmtpMail.EnableSsl = True
-                                    SmtpMail.UseDefaultCredentials = False
-                                    SmtpMail.Credentials = basicAuthenticationInfo
-                                    SmtpMail.DeliveryMethod = SmtpDeliveryMethod.Network
+                                        SmtpMail.Host = GetSMTPServer()
+                                        SmtpMail.Port = CInt(GetSMTPPort())
+                                        SmtpMail.EnableSsl = True
+                                        SmtpMail.UseDefaultCredentials = False
+                                        SmtpMail.Credentials = basicAuthenticationInfo
+                                        SmtpMail.DeliveryMethod = SmtpDeliveryMethod.Network
 
-                                    SmtpMail.Send(Mail)
+                                        SmtpMail.Send(Mail)
+                                    End Using
                                 Catch ex As Exception
                                     lblMessage.Text = ex.Message & " - Site Manager Email Failure"
                                 End Try

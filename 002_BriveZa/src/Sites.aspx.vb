@@ -179,6 +179,7 @@ Public Class Sites
                         Dim ddlistitem As New ListItem
                         ddlistitem.Value = GetInteger(SiteManagerTable.Rows(UserCount), "User_ID")
                         ddlistitem.Text = GetString(SiteManagerTable.Rows(UserCount), "User_FirstName") & " " & GetString(SiteManagerTable.Rows(UserCount), "User_LastName")
+                        ddlistitem.Selected = (GetInteger(SiteDataTable.Rows(0), "User_ID") = ddlistitem.Value)
                         ddSiteManager.Items.Add(ddlistitem)
                     Next
 
@@ -452,7 +453,7 @@ Public Class Sites
         Response.AddHeader("content-disposition", "attachment;filename=Sites.xls")
         Response.Charset = ""
         Response.Cache.SetCacheability(HttpCacheability.NoCache)
-        Response.ContentType = "application/vnd.word"
+        Response.ContentType = "application/vnd.ms-excel"
         Dim stringWrite As New System.IO.StringWriter()
         Dim htmlWrite As New HtmlTextWriter(stringWrite)
         Dim dt As New DataTable()

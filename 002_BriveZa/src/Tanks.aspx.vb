@@ -166,6 +166,7 @@ Public Class Tanks
                         Dim NewSiteItem As New ListItem
                         NewSiteItem.Value = SQLServer.GetInteger(OleDBTableSites.Rows(IntCounter3), "Site_ID")
                         NewSiteItem.Text = SQLServer.GetString(OleDBTableSites.Rows(IntCounter3), "Site_Name")
+                        NewSiteItem.Selected = (SQLServer.GetInteger(OleDBTable.Rows(0), "Site_ID") = NewSiteItem.Value)
                         ddSites.Items.Add(NewSiteItem)
                     Next
 
@@ -411,7 +412,7 @@ Public Class Tanks
         Response.AddHeader("content-disposition", "attachment;filename=Tanks.xls")
         Response.Charset = ""
         Response.Cache.SetCacheability(HttpCacheability.NoCache)
-        Response.ContentType = "application/vnd.word"
+        Response.ContentType = "application/vnd.ms-excel"
         Dim stringWrite As New StringWriter()
         Dim htmlWrite As New HtmlTextWriter(stringWrite)
         Dim dt2 As New DataTable()

@@ -476,7 +476,7 @@ Partial Class Users
         Response.AddHeader("content-disposition", "attachment;filename=Users.xls")
         Response.Charset = ""
         Response.Cache.SetCacheability(HttpCacheability.NoCache)
-        Response.ContentType = "application/vnd.word"
+        Response.ContentType = "application/vnd.ms-excel"
 
         Dim stringWrite As System.IO.StringWriter = New System.IO.StringWriter()
         Dim htmlWrite As System.Web.UI.HtmlTextWriter = New HtmlTextWriter(stringWrite)

@@ -40,7 +40,9 @@ Partial Public Class Valves
             Try
                 caldate = txtValve_CalibrationDate.Text
             Catch ex As Exception
-
+                lblMessage.Text = "Please make sure you selected a valid Calibration Date!"
+                mpeValve.Show()
+                Exit Sub
             End Try
         End If
         Dim dueDate As Date = caldate.AddYears(1)

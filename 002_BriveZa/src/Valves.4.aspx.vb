@@ -77,10 +77,15 @@ Partial Public Class Valves
             End If
 
             e.Row.Cells(11).Text = ""
-            ReportDate = e.Row.Cells(12).Text
-            e.Row.Cells(12).Text = ReportDate.ToString(AppSettings("DateFormat"))
-            ReportDate = e.Row.Cells(14).Text
-            e.Row.Cells(14).Text = ReportDate.ToString(AppSettings("DateFormat"))
+            ' A valve with no date keeps the empty cell.
+            If IsDate(e.Row.Cells(12).Text) Then
+                ReportDate = e.Row.Cells(12).Text
+                e.Row.Cells(12).Text = ReportDate.ToString(AppSettings("DateFormat"))
+            End If
+            If IsDate(e.Row.Cells(14).Text) Then
+                ReportDate = e.Row.Cells(14).Text
+                e.Row.Cells(14).Text = ReportDate.ToString(AppSettings("DateFormat"))
+            End If
 
 
 

@@ -88,7 +88,7 @@ Partial Public Class Valves
         Response.AddHeader("content-disposition", "attachment;filename=Valves.xls")
         Response.Charset = ""
         Response.Cache.SetCacheability(HttpCacheability.NoCache)
-        Response.ContentType = "application/vnd.word"
+        Response.ContentType = "application/vnd.ms-excel"
 
         Dim stringWrite As New StringWriter()
         Dim htmlWrite As New HtmlTextWriter(stringWrite)

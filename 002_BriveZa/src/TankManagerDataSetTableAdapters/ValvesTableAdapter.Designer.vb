@@ -161,13 +161,12 @@ Namespace TankManagerDataSetTableAdapters
                 "[Valve_TankNumber], [Valve_CalibrationDate], [Valve_CalibrationCert], [Valve_Cali"& _ 
                 "bratedSetPres], [Valve_CalibratedsetVac], [Valve_Notes], [Valve_DueDate], [Valve"& _ 
                 "_DaysOverdue], [Valve_CreatedDate], [Valve_CreatedBy], [Valve_ModifiedDate], [Va"& _ 
-                "lve_ModifiedBy], [Deleted], [Valve_Reference], [Valve_Reference], [Valve_Referen"& _ 
-                "ce]) VALUES (@Valve_Reference, @Client_ID, @Site_ID, @Tank_ID, @Valve_Size, @Val"& _ 
-                "ve_Model, @Valve_Type, @Valve_Description, @Valve_Status, @Valve_TankNumber, @Va"& _ 
-                "lve_CalibrationDate, @Valve_CalibrationCert, @Valve_CalibratedSetPres, @Valve_Ca"& _ 
-                "libratedsetVac, @Valve_Notes, @Valve_DueDate, @Valve_DaysOverdue, @Valve_CreatedDate"& _ 
-                ", @Valve_CreatedBy, @Valve_ModifiedDate, @Valve_ModifiedBy, @Deleted, @Client_Na"& _ 
-                "me, @Site_Name, @Tank_Name)"
+                "lve_ModifiedBy], [Deleted]) VALUES (@Valve_Reference, @Client_ID, @Site_ID, @Tan"& _ 
+                "k_ID, @Valve_Size, @Valve_Model, @Valve_Type, @Valve_Description, @Valve_Status,"& _ 
+                " @Valve_TankNumber, @Valve_CalibrationDate, @Valve_CalibrationCert, @Valve_Calib"& _ 
+                "ratedSetPres, @Valve_CalibratedsetVac, @Valve_Notes, @Valve_DueDate, @Valve_Days"& _ 
+                "Overdue, @Valve_CreatedDate, @Valve_CreatedBy, @Valve_ModifiedDate, @Valve_Modif"& _ 
+                "iedBy, @Deleted)"
             Me._adapter.InsertCommand.CommandType = Global.System.Data.CommandType.Text
             Me._adapter.InsertCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@Valve_Reference", Global.System.Data.SqlDbType.VarChar, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "Valve_Reference", Global.System.Data.DataRowVersion.Current, false, Nothing, "", "", ""))
             Me._adapter.InsertCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@Client_ID", Global.System.Data.SqlDbType.Int, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "Client_ID", Global.System.Data.DataRowVersion.Current, false, Nothing, "", "", ""))
@@ -194,6 +193,29 @@ Namespace TankManagerDataSetTableAdapters
             Me._adapter.InsertCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@Client_Name", Global.System.Data.SqlDbType.VarChar, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "Client_Name", Global.System.Data.DataRowVersion.Current, false, Nothing, "", "", ""))
             Me._adapter.InsertCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@Site_Name", Global.System.Data.SqlDbType.VarChar, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "Site_Name", Global.System.Data.DataRowVersion.Current, false, Nothing, "", "", ""))
             Me._adapter.InsertCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@Tank_Name", Global.System.Data.SqlDbType.VarChar, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "Tank_Name", Global.System.Data.DataRowVersion.Current, false, Nothing, "", "", ""))
+            Me._adapter.UpdateCommand = New Global.System.Data.SqlClient.SqlCommand()
+            Me._adapter.UpdateCommand.Connection = Me.Connection
+            Me._adapter.UpdateCommand.CommandText = "UPDATE [dbo].[Valves] SET [Valve_Reference] = @Valve_Reference, [Client_ID] = @Cl"& _ 
+                "ient_ID, [Site_ID] = @Site_ID, [Tank_ID] = @Tank_ID, [Valve_Size] = @Valve_Size,"& _ 
+                " [Valve_Model] = @Valve_Model, [Valve_Type] = @Valve_Type, [Valve_Description] ="& _ 
+                " @Valve_Description, [Valve_Status] = @Valve_Status, [Valve_TankNumber] = @Valve"& _ 
+                "_TankNumber, [Valve_CalibrationDate] = @Valve_CalibrationDate, [Valve_Calibratio"& _ 
+                "nCert] = @Valve_CalibrationCert, [Valve_CalibratedSetPres] = @Valve_CalibratedSe"& _ 
+                "tPres, [Valve_CalibratedsetVac] = @Valve_CalibratedsetVac, [Valve_Notes] = @Valv"& _ 
+                "e_Notes, [Valve_DueDate] = @Valve_DueDate, [Valve_DaysOverdue] = @Valve_DaysOver"& _ 
+                "due, [Valve_CreatedDate] = @Valve_CreatedDate, [Valve_CreatedBy] = @Valve_Create"& _ 
+                "dBy, [Valve_ModifiedDate] = @Valve_ModifiedDate, [Valve_ModifiedBy] = @Valve_Mod"& _ 
+                "ifiedBy, [Deleted] = @Deleted WHERE ([Valve_ID] = @Original_Valve_ID)"
+            Me._adapter.UpdateCommand.CommandType = Global.System.Data.CommandType.Text
+            For Each parameter As Global.System.ICloneable In Me._adapter.InsertCommand.Parameters
+                Me._adapter.UpdateCommand.Parameters.Add(parameter.Clone())
+            Next
+            Me._adapter.UpdateCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@Original_Valve_ID", Global.System.Data.SqlDbType.Int, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "Valve_ID", Global.System.Data.DataRowVersion.Original, false, Nothing, "", "", ""))
+            Me._adapter.DeleteCommand = New Global.System.Data.SqlClient.SqlCommand()
+            Me._adapter.DeleteCommand.Connection = Me.Connection
+            Me._adapter.DeleteCommand.CommandText = "DELETE FROM [dbo].[Valves] WHERE ([Valve_ID] = @Original_Valve_ID)"
+            Me._adapter.DeleteCommand.CommandType = Global.System.Data.CommandType.Text
+            Me._adapter.DeleteCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@Original_Valve_ID", Global.System.Data.SqlDbType.Int, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "Valve_ID", Global.System.Data.DataRowVersion.Original, false, Nothing, "", "", ""))
         End Sub
         
         <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
