@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Starts the database: MariaDB on 127.0.0.1:3307 with its data in .run/mariadb, the site's
-# database created from 002_BriveZa/src/App_Data/schema.sql when it is new, and the SQL Server
+# database created from BriveZa/src/App_Data/schema.sql when it is new, and the SQL Server
 # stand-in (stubs/SqlServer, built by the solution) on the port its settings.json gives.
 set -euo pipefail
 bash "$(dirname "$0")/packages.sh"
@@ -31,7 +31,7 @@ if [ -z "$(sql -N -e "SHOW DATABASES LIKE '$db'")" ]; then
 		CREATE USER '$user'@'127.0.0.1' IDENTIFIED BY '$password';
 		GRANT ALL ON $db.* TO '$user'@'localhost';
 		GRANT ALL ON $db.* TO '$user'@'127.0.0.1';"
-	sql "$db" <002_BriveZa/src/App_Data/schema.sql
+	sql "$db" <BriveZa/src/App_Data/schema.sql
 fi
 
 # The SQL Server stand-in, restarted so that it runs the code just built.

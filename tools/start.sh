@@ -5,7 +5,7 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 root=$PWD
 run=$root/.run
-site=$root/002_BriveZa/src
+site=$root/BriveZa/src
 port=8080
 bash tools/packages.sh
 dotnet build BriveZa.sln
