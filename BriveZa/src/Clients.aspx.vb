@@ -87,7 +87,7 @@ Public Class Clients
         End If
     End Sub
 
-    Protected Sub bttnProductAdd_Click(sender As Object, e As ImageClickEventArgs) Handles bttnClientsAdd.Click
+    Protected Sub bttnClientsAdd_Click(sender As Object, e As ImageClickEventArgs) Handles bttnClientsAdd.Click
 
         Session("Client") = 0
         txtClient_Name.Text = ""
@@ -110,7 +110,7 @@ Public Class Clients
         mpeClient.Show()
     End Sub
 
-    Protected Sub bttnCompanyProductAction_Click(sender As Object, e As EventArgs) Handles bttnCompanyClientAction.Click
+    Protected Sub bttnCompanyClientAction_Click(sender As Object, e As EventArgs) Handles bttnCompanyClientAction.Click
 
         Dim clientRef As String = Replace(txtClient_Reference.Text, "'", "`")
         Dim clientName As String = Replace(txtClient_Name.Text, "'", "`")
@@ -227,7 +227,7 @@ Public Class Clients
         e.Row.Cells(7).HorizontalAlign = HorizontalAlign.Left
     End Sub
 
-    Protected Sub bttnCompanyProductDelete_Click(sender As Object, e As EventArgs) Handles bttnCompanyClientDelete.Click
+    Protected Sub bttnCompanyClientDelete_Click(sender As Object, e As EventArgs) Handles bttnCompanyClientDelete.Click
 
         Dim dt As New DataTable
         dt = ExecuteDataTable(GetDBSettings(), "UPDATE Clients SET Deleted=1 WHERE Client_ID=" & Session("Client") & "")
@@ -241,7 +241,7 @@ Public Class Clients
         GridViewClients.DataBind()
     End Sub
 
-    Protected Sub bttnProductsSearch_Click(sender As Object, e As ImageClickEventArgs) Handles bttnClientsSearch.Click
+    Protected Sub bttnClientsSearch_Click(sender As Object, e As ImageClickEventArgs) Handles bttnClientsSearch.Click
 
         Dim dt2 As New DataTable
         dt2 = ExecuteDataTable(GetDBSettings(), "SELECT Client_ID,Client_Reference,Client_Name,Client_ContactPerson,Client_ContactMobile," +

@@ -7,7 +7,7 @@ Partial Public Class Dashboard
     Inherits System.Web.UI.Page
 
     ' uses search text box to search for provided filter across the valve columns
-    Protected Sub bttnProductsSearch_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles bttnValvesSearch.Click
+    Protected Sub bttnValvesSearch_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles bttnValvesSearch.Click
 
         Dim Sort As String = "Valve_DueDate"
         If Request.QueryString("order") <> "" Then Sort = Request.QueryString("order")

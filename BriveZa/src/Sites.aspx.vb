@@ -204,7 +204,7 @@ Public Class Sites
 
     End Sub
 
-    Protected Sub bttnProductAdd_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles bttnSitesAdd.Click
+    Protected Sub bttnSitesAdd_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles bttnSitesAdd.Click
 
         Session("Site") = 0
         txtSite_Reference.Text = ""
@@ -260,7 +260,7 @@ Public Class Sites
         mpeSite.Show()
 
     End Sub
-    Protected Sub bttnCompanyProductAction_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bttnCompanySiteAction.Click
+    Protected Sub bttnCompanySiteAction_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bttnCompanySiteAction.Click
 
         Dim sitename As String = Replace(txtSite_Name.Text, "'", "`")
 
@@ -358,7 +358,7 @@ Public Class Sites
     End Sub
 
 
-    Protected Sub bttnCompanyProductDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bttnCompanySiteDelete.Click
+    Protected Sub bttnCompanySiteDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bttnCompanySiteDelete.Click
 
         Dim DeleteSiteTable As New DataTable
         DeleteSiteTable = ExecuteDataTable(GetDBSettings(), "UPDATE Sites SET Deleted=1 WHERE Site_ID=" & CInt(Session("Site")) & "")
@@ -379,7 +379,7 @@ Public Class Sites
         GridViewSites.DataSource = ResultTable
         GridViewSites.DataBind()
     End Sub
-    Protected Sub bttnProductsSearch_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles bttnSitesSearch.Click
+    Protected Sub bttnSitesSearch_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles bttnSitesSearch.Click
 
         Dim ResultTable As New DataTable
 

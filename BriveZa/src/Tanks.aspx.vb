@@ -192,7 +192,7 @@ Public Class Tanks
 
     End Sub
 
-    Protected Sub bttnProductAdd_Click(sender As Object, e As ImageClickEventArgs) Handles bttnTanksAdd.Click
+    Protected Sub bttnTanksAdd_Click(sender As Object, e As ImageClickEventArgs) Handles bttnTanksAdd.Click
 
         'Set details to session
         Session("Tank") = 0
@@ -254,7 +254,7 @@ Public Class Tanks
 
     End Sub
 
-    Protected Sub bttnCompanyProductAction_Click(sender As Object, e As EventArgs) Handles bttnCompanyTankAction.Click
+    Protected Sub bttnCompanyTankAction_Click(sender As Object, e As EventArgs) Handles bttnCompanyTankAction.Click
 
         Dim TankName As String = Replace(txtTank_Name.Text, "'", "`")
 
@@ -332,7 +332,7 @@ Public Class Tanks
         e.Row.Cells(6).HorizontalAlign = HorizontalAlign.Left
 
     End Sub
-    Protected Sub bttnCompanyProductDelete_Click(sender As Object, e As EventArgs) Handles bttnCompanyTankDelete.Click
+    Protected Sub bttnCompanyTankDelete_Click(sender As Object, e As EventArgs) Handles bttnCompanyTankDelete.Click
 
         Dim OleDBTable As New DataTable
         OleDBTable = SQLServer.ExecuteDataTable(GetDBSettings(), "UPDATE Tanks SET Deleted=1 WHERE Tank_ID=" & Session("Tank") & "")
@@ -349,7 +349,7 @@ Public Class Tanks
 
     End Sub
 
-    Protected Sub bttnProductsSearch_Click(sender As Object, e As ImageClickEventArgs) Handles bttnTanksSearch.Click
+    Protected Sub bttnTanksSearch_Click(sender As Object, e As ImageClickEventArgs) Handles bttnTanksSearch.Click
 
         Dim OleDBTableTanks As New DataTable
         If ddClient.SelectedItem.Value = 0 Then

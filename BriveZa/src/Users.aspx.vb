@@ -237,7 +237,7 @@ Partial Class Users
         End If
     End Sub
 
-    Protected Sub bttnProductAdd_Click(sender As Object, e As System.Web.UI.ImageClickEventArgs) Handles bttnUsersAdd.Click
+    Protected Sub bttnUsersAdd_Click(sender As Object, e As System.Web.UI.ImageClickEventArgs) Handles bttnUsersAdd.Click
         Session("User") = 0
 
         txtUsername.Text = ""
@@ -317,7 +317,7 @@ Partial Class Users
         mpeUser.Show()
     End Sub
 
-    Protected Sub bttnCompanyProductAction_Click(sender As Object, e As System.EventArgs) Handles bttnCompanyUserAction.Click
+    Protected Sub bttnCompanyUserAction_Click(sender As Object, e As System.EventArgs) Handles bttnCompanyUserAction.Click
         Dim Username As String = Replace(txtUsername.Text, "'", "`")
 
         If Username = "" Then
@@ -399,7 +399,7 @@ Partial Class Users
         e.Row.Cells(8).HorizontalAlign = HorizontalAlign.Left
     End Sub
 
-    Protected Sub bttnCompanyProductDelete_Click(sender As Object, e As System.EventArgs) Handles bttnCompanyUserDelete.Click
+    Protected Sub bttnCompanyUserDelete_Click(sender As Object, e As System.EventArgs) Handles bttnCompanyUserDelete.Click
         Dim dt As New DataTable
         dt = Datalayer.SQLServer.ExecuteDataTable(BriveZa.ModMain.GetDBSettings, "UPDATE Users SET Deleted=1 WHERE User_ID=" & Session("User") & "")
 
@@ -414,7 +414,7 @@ Partial Class Users
         GridViewUsers.DataBind()
     End Sub
 
-    Protected Sub bttnProductsSearch_Click(sender As Object, e As System.Web.UI.ImageClickEventArgs) Handles bttnUsersSearch.Click
+    Protected Sub bttnUsersSearch_Click(sender As Object, e As System.Web.UI.ImageClickEventArgs) Handles bttnUsersSearch.Click
         Dim dt As New DataTable
         If ddClient.SelectedItem.Value = 0 Then
             dt = Datalayer.SQLServer.ExecuteDataTable(BriveZa.ModMain.GetDBSettings, "SELECT User_ID,Client_ID,User_SecurityLevel,UserName,User_FirstName,User_LastName,User_Mobile,User_Email,User_Notes FROM Users WHERE Deleted=0 AND (User_FirstName like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Username like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR User_LastName like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR User_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) ")

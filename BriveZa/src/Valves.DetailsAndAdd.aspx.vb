@@ -92,7 +92,7 @@ Partial Public Class Valves
     ''' Clears the popup for a new valve. Size and days overdue start at "0"; every other field
     ''' starts empty.
     ''' </summary>
-    Protected Sub bttnProductAdd_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles bttnValvesAdd.Click
+    Protected Sub bttnValvesAdd_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles bttnValvesAdd.Click
         ' A session value of 0 marks the popup as creating a new record rather than editing one.
         Me.Session("Valve") = 0
         txtValve_Reference.Text = ""

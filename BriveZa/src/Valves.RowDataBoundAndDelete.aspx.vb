@@ -115,7 +115,7 @@ Partial Public Class Valves
     End Sub
 
 
-    Protected Sub bttnCompanyProductDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bttnCompanyValveDelete.Click
+    Protected Sub bttnCompanyValveDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bttnCompanyValveDelete.Click
         Dim DT As New DataTable
         DT = SQLServer.ExecuteDataTable(GetDBSettings(), "UPDATE Valves SET Deleted=1 WHERE Valve_ID=" & CLng(Session("Valve")) & "")
 

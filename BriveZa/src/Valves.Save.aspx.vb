@@ -9,7 +9,7 @@ Imports BriveZa.BriveZa
 Partial Public Class Valves
     Inherits System.Web.UI.Page
 
-    Protected Sub bttnCompanyProductAction_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bttnCompanyValveAction.Click
+    Protected Sub bttnCompanyValveAction_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bttnCompanyValveAction.Click
         Dim GroupID As String
         Dim ClientId As String = Replace(txtValve_Reference.Text, "'", "`")
         Dim Valve_Notes As String = Replace(txtValve_Notes.Text, "'", "`")

@@ -4,7 +4,7 @@ Imports BriveZa.BriveZa
 Partial Public Class Valves
     Inherits System.Web.UI.Page
 
-    Protected Sub bttnProductsSearch_Click(sender As Object, e As System.Web.UI.ImageClickEventArgs) Handles bttnValvesSearch.Click
+    Protected Sub bttnValvesSearch_Click(sender As Object, e As System.Web.UI.ImageClickEventArgs) Handles bttnValvesSearch.Click
         Dim UserGroup As String = Session("Group")
         Dim dt As New DataTable
         If ddClient.SelectedItem.Value = 0 Then
