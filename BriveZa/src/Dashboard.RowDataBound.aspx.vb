@@ -212,10 +212,10 @@ Partial Public Class Dashboard
         ' All cell indices assume the column order set in the page markup.
         If e.Row.RowIndex > -1 Then
 
-            Dim OHTCID As Integer
+            Dim valveId As Integer
             ' The implicit conversion needs numeric text. Anything else throws and stops the row
             ' from binding.
-            OHTCID = e.Row.Cells(2).Text
+            valveId = e.Row.Cells(2).Text
 
             ' These cells arrive holding IDs and are overwritten with display names. Code that
             ' reads cells 4 to 6 after this point sees names, not IDs.

@@ -1,6 +1,5 @@
 Imports System.Drawing
 Imports System.Data.SqlClient
-Imports DataLayer.AppCode.BO
 Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
@@ -9,7 +8,6 @@ Imports System.Resources
 Imports System.Web.UI.WebControls.WebControl
 Imports Microsoft.Reporting.WebForms
 
-Imports DataLayer.AppCode
 Partial Public Class Dashboard
     Inherits System.Web.UI.Page
 

@@ -199,7 +199,7 @@ Public Class Scheduler
                         ' second is added, as in GARRITIXCLIENTS_yyyyMMddHHmmss.pdf. FileMode.Create
                         ' overwrites a file with the same name, and characters not allowed in a
                         ' path make FileStream throw.
-                        fullName = destinationPath & Replace(ClientName, " ", "").ToUpper() & "_" & Date.Now.ToString("yyyyMMddHHmmss").ToString() & "." & extension
+                        fullName = destinationPath & Replace(ClientName, " ", "").ToUpper() & "_" & Date.Now.ToString("yyyyMMddHHmmss") & "." & extension
                         Dim fs As New FileStream(fullName, FileMode.Create)
                         fs.Write(bytes, 0, bytes.Length)
                         ' The stream is closed before the Attachment below opens the same file by
@@ -387,7 +387,7 @@ Public Class Scheduler
                             ' The file name uses the client name with spaces removed, so a name
                             ' containing characters not allowed in a path fails here as a PDF
                             ' failure.
-                            fullName = destinationPath & Replace("GARRITIX " & dsClients.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Client_Name").ToString(), " ", "").ToUpper() & "_" & Date.Now.ToString("yyyyMMddHHmmss").ToString() & "." & extension
+                            fullName = destinationPath & Replace("GARRITIX " & dsClients.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Client_Name").ToString(), " ", "").ToUpper() & "_" & Date.Now.ToString("yyyyMMddHHmmss") & "." & extension
                             Dim fs As New FileStream(fullName, FileMode.Create)
                             fs.Write(bytes, 0, bytes.Length)
                             fs.Close()
@@ -558,7 +558,7 @@ Public Class Scheduler
                                 ' that differ only by spaces map to the same file within one
                                 ' second, and each email is sent before the next site writes the
                                 ' file.
-                                fullName = destinationPath & Replace("GARRITIX " & dsClients.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Client_Name").ToString() & " " & dsSites.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Site_Name").ToString(), " ", "").ToUpper() & "_" & Date.Now.ToString("yyyyMMddHHmmss").ToString() & "." & extension
+                                fullName = destinationPath & Replace("GARRITIX " & dsClients.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Client_Name").ToString() & " " & dsSites.Tables(0).AsEnumerable().ElementAtOrDefault(0).Item("Site_Name").ToString(), " ", "").ToUpper() & "_" & Date.Now.ToString("yyyyMMddHHmmss") & "." & extension
                                 Dim fs As New FileStream(fullName, FileMode.Create)
                                 fs.Write(bytes, 0, bytes.Length)
                                 fs.Close()

@@ -19,27 +19,27 @@ Partial Public Class Valves
         dtExcelTable.Columns("Valve_ModifiedBy").DataType = Type.GetType("System.String")
         dtExcelTable.Columns("Deleted").DataType = Type.GetType("System.String")
 
-        Dim use As String = CStr(Session("Group"))
+        Dim group As String = CStr(Session("Group"))
         Dim dt As New DataTable
 
         If ddClient.SelectedItem.Value = 0 Then
-            If use = "-1" Then
+            If group = "-1" Then
                 dt = Datalayer.SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) Order By Valve_DueDate ASC ")
             Else
-                dt = Datalayer.SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Valve_Status=" & use & " Order By Valve_DueDate ASC ")
+                dt = Datalayer.SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Valve_Status=" & group & " Order By Valve_DueDate ASC ")
             End If
         Else
             If ddSite.SelectedItem.Value = 0 Then
-                If use = "-1" Then
+                If group = "-1" Then
                     dt = Datalayer.SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CLng(ddClient.SelectedItem.Value) & " Order By Valve_DueDate ASC ")
                 Else
-                    dt = Datalayer.SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CLng(ddClient.SelectedItem.Value) & " AND Valve_Status=" & use & " Order By Valve_DueDate ASC ")
+                    dt = Datalayer.SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CLng(ddClient.SelectedItem.Value) & " AND Valve_Status=" & group & " Order By Valve_DueDate ASC ")
                 End If
             Else
-                If use = "-1" Then
+                If group = "-1" Then
                     dt = Datalayer.SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CLng(ddClient.SelectedItem.Value) & " AND Site_ID=" & CLng(ddSite.SelectedItem.Value) & " Order By Valve_DueDate ASC ")
                 Else
-                    dt = Datalayer.SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CLng(ddClient.SelectedItem.Value) & " AND Site_ID=" & CLng(ddSite.SelectedItem.Value) & " AND Valve_Status=" & use & " Order By Valve_DueDate ASC ")
+                    dt = Datalayer.SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Valves WHERE Deleted=0 AND (Valve_Description like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Size like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Model like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_Type like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_TankNumber like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibrationCert like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedSetPres like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Valve_CalibratedsetVac like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CLng(ddClient.SelectedItem.Value) & " AND Site_ID=" & CLng(ddSite.SelectedItem.Value) & " AND Valve_Status=" & group & " Order By Valve_DueDate ASC ")
                 End If
             End If
         End If
@@ -92,7 +92,6 @@ Partial Public Class Valves
 
         Dim stringWrite As New StringWriter()
         Dim htmlWrite As New HtmlTextWriter(stringWrite)
-        Dim dt_Excel As New DataTable
 
         DataGrid1.DataSource = dtExcelTable
         DataGrid1.DataBind()
@@ -107,11 +106,11 @@ Partial Public Class Valves
         ddSites.Items.Clear()
         Dim dtSites As New DataTable
         dtSites = Datalayer.SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & CLng(ddClients.SelectedItem.Value) & " ")
-        For i = 0 To dtSites.Rows.Count - 1 Step 1
-            Dim objCurrentType As New ListItem
-            objCurrentType.Value = CInt(Datalayer.SQLServer.GetInteger(dtSites.Rows(i), "Site_ID"))
-            objCurrentType.Text = CStr(Datalayer.SQLServer.GetString(dtSites.Rows(i), "Site_Name"))
-            ddSites.Items.Add(objCurrentType)
+        For i = 0 To dtSites.Rows.Count - 1
+            Dim siteItem As New ListItem
+            siteItem.Value = Datalayer.SQLServer.GetInteger(dtSites.Rows(i), "Site_ID")
+            siteItem.Text = Datalayer.SQLServer.GetString(dtSites.Rows(i), "Site_Name")
+            ddSites.Items.Add(siteItem)
         Next
         mpeValve.Show()
     End Sub
@@ -122,17 +121,17 @@ Partial Public Class Valves
 
     Private Sub ddClient_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ddClient.SelectedIndexChanged
         ddSite.Items.Clear()
-        Dim NI As New ListItem
-        NI.Value = 0
-        NI.Text = "All Sites"
-        ddSite.Items.Add(NI)
+        Dim allSites As New ListItem
+        allSites.Value = 0
+        allSites.Text = "All Sites"
+        ddSite.Items.Add(allSites)
         Dim dtSites As New DataTable
         dtSites = Datalayer.SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & CLng(ddClient.SelectedItem.Value) & " Order By Site_Name ASC ")
-        For i = 0 To dtSites.Rows.Count - 1 Step 1
-            Dim objCurrentType As New ListItem
-            objCurrentType.Value = CInt(Datalayer.SQLServer.GetInteger(dtSites.Rows(i), "Site_ID"))
-            objCurrentType.Text = CStr(Datalayer.SQLServer.GetString(dtSites.Rows(i), "Site_Name"))
-            ddSite.Items.Add(objCurrentType)
+        For i = 0 To dtSites.Rows.Count - 1
+            Dim siteItem As New ListItem
+            siteItem.Value = Datalayer.SQLServer.GetInteger(dtSites.Rows(i), "Site_ID")
+            siteItem.Text = Datalayer.SQLServer.GetString(dtSites.Rows(i), "Site_Name")
+            ddSite.Items.Add(siteItem)
         Next
     End Sub
 

@@ -8,7 +8,7 @@ Partial Public Class Valves
         Session("Group") = "3"   'This overrides whatever status is defined in the User settings.
 
         Dim currentStatus As String
-        currentStatus = Session("Group")        '1=Compliant 2=Due  3=Overdue 0=Not compliant -1=All.   See tblTankStatus in database
+        currentStatus = Session("Group")        '0=Recently Calibrated 1=Not Recently Calibrated 2=Due in 30 Days 3=Overdue -1=All
         Dim dtValves As DataTable = New DataTable
 
         'query the table

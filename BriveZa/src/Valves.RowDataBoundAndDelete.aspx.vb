@@ -11,7 +11,7 @@ Partial Public Class Valves
 
     Protected Sub GridViewValves_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles GridViewValves.RowDataBound
         Dim ValveID As Integer
-        Dim ReportDate As Date
+        Dim cellDate As Date
 
 
         If e.Row.RowType = DataControlRowType.Header Then
@@ -79,12 +79,12 @@ Partial Public Class Valves
             e.Row.Cells(11).Text = ""
             ' A valve with no date keeps the empty cell.
             If IsDate(e.Row.Cells(12).Text) Then
-                ReportDate = e.Row.Cells(12).Text
-                e.Row.Cells(12).Text = ReportDate.ToString(AppSettings("DateFormat"))
+                cellDate = e.Row.Cells(12).Text
+                e.Row.Cells(12).Text = cellDate.ToString(AppSettings("DateFormat"))
             End If
             If IsDate(e.Row.Cells(14).Text) Then
-                ReportDate = e.Row.Cells(14).Text
-                e.Row.Cells(14).Text = ReportDate.ToString(AppSettings("DateFormat"))
+                cellDate = e.Row.Cells(14).Text
+                e.Row.Cells(14).Text = cellDate.ToString(AppSettings("DateFormat"))
             End If
 
 
