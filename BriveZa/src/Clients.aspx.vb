@@ -132,26 +132,19 @@ Public Class Clients
                 If FileUpload1.PostedFile Is Nothing OrElse FileUpload1.PostedFile.FileName = "" Then
                 Else
                     Dim fn As String = FileUpload1.FileName
-                    Dim ex As String = System.IO.Path.GetExtension(fn)
+                    Dim extension As String = System.IO.Path.GetExtension(fn)
                     ' The logo is served from Files, so only an image extension is kept.
-                    If Array.IndexOf({".jpg", ".jpeg", ".png", ".gif", ".bmp"}, ex.ToLower()) < 0 Then Throw New ArgumentException("Please make sure the logo is a JPG, PNG, GIF or BMP image!")
+                    If Array.IndexOf({".jpg", ".jpeg", ".png", ".gif", ".bmp"}, extension.ToLower()) < 0 Then Throw New ArgumentException("Please make sure the logo is a JPG, PNG, GIF or BMP image!")
                     Dim path As String = Server.MapPath("Files\")
                     Dim newFn As String = Guid.NewGuid().ToString
 
-                    fn = newFn
-
-                    Dim fileNameStr As String = FileUpload1.PostedFile.ContentLength & " bytes"
-                    Dim fls As Integer = FileUpload1.PostedFile.ContentLength
-                    If Math.Round((fls / 1024), 2) > 1 Then fileNameStr = Math.Round((fls / 1024), 2) & " Kb"
-                    If Math.Round((fls / 1024 / 1024), 2) > 1 Then fileNameStr = Math.Round((fls / 1024 / 1024), 2) & " Mb"
-
-                    fileName = "Files/" + newFn + ex
+                    fileName = "Files/" + newFn + extension
 
                     If File.Exists(path + newFn) Then
                         File.Delete(path + newFn)
                     End If
 
-                    FileUpload1.PostedFile.SaveAs(path + newFn + ex)
+                    FileUpload1.PostedFile.SaveAs(path + newFn + extension)
 
                 End If
             Catch ex As Exception
@@ -297,7 +290,6 @@ Public Class Clients
         Response.ContentType = "application/vnd.ms-excel"
         Dim stringWrite As New StringWriter()
         Dim htmlWrite As New HtmlTextWriter(stringWrite)
-        Dim dg As New DataTable
         DataGrid1.DataSource = dtEx
         DataGrid1.DataBind()
 

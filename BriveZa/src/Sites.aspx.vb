@@ -283,13 +283,13 @@ Public Class Sites
 
             If bttnCompanySiteAction.Text = "Update" Then
 
-                Dim UpdateSQLunt As New DataTable
-                UpdateSQLunt = ExecuteDataTable(GetDBSettings(), "UPDATE Sites SET Site_Reference='" & siteref & "',Site_Name='" & sitename & "',Client_ID=" & CInt(ddClients.SelectedItem.Value) & ",User_ID=" & siteUserID & ",Site_ModifiedDate='" & System.DateTime.Now.ToString(ConfigurationManager.AppSettings("DateTimeFormat")) & "',Site_ModifiedBy=" & CInt(Session("User_ID")) & ",Site_Notes='" & sitenotes & "' WHERE Site_ID=" & CInt(Session("Site")) & "")
+                Dim dt As New DataTable
+                dt = ExecuteDataTable(GetDBSettings(), "UPDATE Sites SET Site_Reference='" & siteref & "',Site_Name='" & sitename & "',Client_ID=" & CInt(ddClients.SelectedItem.Value) & ",User_ID=" & siteUserID & ",Site_ModifiedDate='" & System.DateTime.Now.ToString(ConfigurationManager.AppSettings("DateTimeFormat")) & "',Site_ModifiedBy=" & CInt(Session("User_ID")) & ",Site_Notes='" & sitenotes & "' WHERE Site_ID=" & CInt(Session("Site")) & "")
 
             Else
 
-                Dim InsertSQL As New DataTable
-                InsertSQL = ExecuteDataTable(GetDBSettings(), "INSERT INTO Sites(Site_Reference,Site_Name,Client_ID,User_ID,Site_CreatedDate,Site_CreatedBy,Site_ModifiedDate,Site_ModifiedBy,Site_Notes,Deleted) " & _
+                Dim dt As New DataTable
+                dt = ExecuteDataTable(GetDBSettings(), "INSERT INTO Sites(Site_Reference,Site_Name,Client_ID,User_ID,Site_CreatedDate,Site_CreatedBy,Site_ModifiedDate,Site_ModifiedBy,Site_Notes,Deleted) " & _
                                              "VALUES('" & siteref & "','" & sitename & "'," & CInt(ddClients.SelectedItem.Value) & "," & siteUserID & ",'" & System.DateTime.Now.ToString(ConfigurationManager.AppSettings("DateTimeFormat")) & "'," & CInt(Session("User_ID")) & ",'" & System.DateTime.Now.ToString(ConfigurationManager.AppSettings("DateTimeFormat")) & "'," & CInt(Session("User_ID")) & ",'" & sitenotes & "',0) ")
 
             End If
@@ -456,7 +456,6 @@ Public Class Sites
         Response.ContentType = "application/vnd.ms-excel"
         Dim stringWrite As New System.IO.StringWriter()
         Dim htmlWrite As New HtmlTextWriter(stringWrite)
-        Dim dt As New DataTable()
         DataGrid1.DataSource = ReportDataTable
         DataGrid1.DataBind()
         DataGrid1.RenderControl(htmlWrite)

@@ -40,13 +40,13 @@ Public Class Tanks
             End If
             ddClient.Items.Add(NewClientItem)
 
-            Dim OleDBTableClients As New DataTable
-            OleDBTableClients = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Client_ID, Client_Name FROM Clients WHERE Deleted=0 ORDER BY Client_Name ASC")
+            Dim dtClients As New DataTable
+            dtClients = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Client_ID, Client_Name FROM Clients WHERE Deleted=0 ORDER BY Client_Name ASC")
 
-            For IntCounter = 0 To OleDBTableClients.Rows.Count - 1
+            For IntCounter = 0 To dtClients.Rows.Count - 1
                 Dim NewClientItem2 As New ListItem
-                NewClientItem2.Value = SQLServer.GetInteger(OleDBTableClients.Rows(IntCounter), "Client_ID")
-                NewClientItem2.Text = SQLServer.GetString(OleDBTableClients.Rows(IntCounter), "Client_Name")
+                NewClientItem2.Value = SQLServer.GetInteger(dtClients.Rows(IntCounter), "Client_ID")
+                NewClientItem2.Text = SQLServer.GetString(dtClients.Rows(IntCounter), "Client_Name")
                 If Not Session("Client_ID") = 0 Then
                     If Session("Client_ID") = NewClientItem2.Value Then
                         NewClientItem2.Selected = True
@@ -58,15 +58,15 @@ Public Class Tanks
             Next
 
             'Tanks
-            Dim OleDBTableTanks As New DataTable
+            Dim dtTanks As New DataTable
 
             If ddClient.SelectedItem.Value = 0 Then
-                OleDBTableTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) ")
+                dtTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) ")
             Else
-                OleDBTableTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CInt(ddClient.SelectedItem.Value) & " ")
+                dtTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CInt(ddClient.SelectedItem.Value) & " ")
             End If
 
-            GridViewTanks.DataSource = OleDBTableTanks
+            GridViewTanks.DataSource = dtTanks
             GridViewTanks.DataBind()
 
             'Add
@@ -88,10 +88,10 @@ Public Class Tanks
                 'Show details
                 ddClients.Items.Clear()
 
-                For IntCounter = 0 To OleDBTableClients.Rows.Count - 1
+                For IntCounter = 0 To dtClients.Rows.Count - 1
                     Dim NewClientItem2 As New ListItem
-                    NewClientItem2.Value = SQLServer.GetInteger(OleDBTableClients.Rows(IntCounter), "Client_ID")
-                    NewClientItem2.Text = SQLServer.GetString(OleDBTableClients.Rows(IntCounter), "Client_Name")
+                    NewClientItem2.Value = SQLServer.GetInteger(dtClients.Rows(IntCounter), "Client_ID")
+                    NewClientItem2.Text = SQLServer.GetString(dtClients.Rows(IntCounter), "Client_Name")
                     If Not Session("Client_ID") = 0 Then
                         If Session("Client_ID") = NewClientItem2.Value Then
                             NewClientItem2.Selected = True
@@ -102,18 +102,18 @@ Public Class Tanks
                     If IntCounter = 0 Then
 
                         ddSites.Items.Clear()
-                        Dim OleDBTableSites As New DataTable
+                        Dim dtSites As New DataTable
 
                         If Not Session("Client_ID") = 0 Then
-                            OleDBTableSites = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & Session("Client_ID") & " ")
+                            dtSites = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & Session("Client_ID") & " ")
                         Else
-                            OleDBTableSites = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & NewClientItem2.Value & " ")
+                            dtSites = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & NewClientItem2.Value & " ")
                         End If
 
-                        For IntCounter3 = 0 To OleDBTableSites.Rows.Count - 1
+                        For IntCounter3 = 0 To dtSites.Rows.Count - 1
                             Dim NewSiteItem As New ListItem
-                            NewSiteItem.Value = SQLServer.GetInteger(OleDBTableSites.Rows(IntCounter3), "Site_ID")
-                            NewSiteItem.Text = SQLServer.GetString(OleDBTableSites.Rows(IntCounter3), "Site_Name")
+                            NewSiteItem.Value = SQLServer.GetInteger(dtSites.Rows(IntCounter3), "Site_ID")
+                            NewSiteItem.Text = SQLServer.GetString(dtSites.Rows(IntCounter3), "Site_Name")
                             ddSites.Items.Add(NewSiteItem)
                         Next
                     End If
@@ -133,40 +133,40 @@ Public Class Tanks
 
     Protected Sub ViewCompanyTankDetails(sender As Object, e As EventArgs)
 
-        Dim RowIndex As String = DirectCast(sender, LinkButton).CommandArgument
+        Dim tankId As String = DirectCast(sender, LinkButton).CommandArgument
 
-        Dim OleDBTable As New DataTable
-        OleDBTable = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Tanks WHERE Tank_ID=" & CInt(RowIndex) & "")
+        Dim dt As New DataTable
+        dt = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Tanks WHERE Tank_ID=" & CInt(tankId) & "")
 
-        If OleDBTable.Rows.Count > 0 Then
+        If dt.Rows.Count > 0 Then
             'Set details to session
-            Session("Tank") = CInt(RowIndex)
+            Session("Tank") = CInt(tankId)
 
             'Show details
             ddClients.Items.Clear()
 
-            Dim OleDBTableClients As New DataTable
-            OleDBTableClients = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Client_ID, Client_Name FROM Clients WHERE Deleted=0 ORDER BY Client_Name ASC")
+            Dim dtClients As New DataTable
+            dtClients = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Client_ID, Client_Name FROM Clients WHERE Deleted=0 ORDER BY Client_Name ASC")
 
             Dim IntCounter As Integer
 
-            For IntCounter = 0 To OleDBTableClients.Rows.Count - 1
+            For IntCounter = 0 To dtClients.Rows.Count - 1
                 Dim NewClientItem As New ListItem
-                NewClientItem.Value = SQLServer.GetInteger(OleDBTableClients.Rows(IntCounter), "Client_ID")
-                NewClientItem.Text = SQLServer.GetString(OleDBTableClients.Rows(IntCounter), "Client_Name")
+                NewClientItem.Value = SQLServer.GetInteger(dtClients.Rows(IntCounter), "Client_ID")
+                NewClientItem.Text = SQLServer.GetString(dtClients.Rows(IntCounter), "Client_Name")
 
-                If SQLServer.GetInteger(OleDBTable.Rows(0), "Client_ID") = NewClientItem.Value Then
+                If SQLServer.GetInteger(dt.Rows(0), "Client_ID") = NewClientItem.Value Then
                     NewClientItem.Selected = True
 
                     ddSites.Items.Clear()
-                    Dim OleDBTableSites As New DataTable
-                    OleDBTableSites = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & NewClientItem.Value & " ")
+                    Dim dtSites As New DataTable
+                    dtSites = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & NewClientItem.Value & " ")
 
-                    For IntCounter3 = 0 To OleDBTableSites.Rows.Count - 1
+                    For IntCounter3 = 0 To dtSites.Rows.Count - 1
                         Dim NewSiteItem As New ListItem
-                        NewSiteItem.Value = SQLServer.GetInteger(OleDBTableSites.Rows(IntCounter3), "Site_ID")
-                        NewSiteItem.Text = SQLServer.GetString(OleDBTableSites.Rows(IntCounter3), "Site_Name")
-                        NewSiteItem.Selected = (SQLServer.GetInteger(OleDBTable.Rows(0), "Site_ID") = NewSiteItem.Value)
+                        NewSiteItem.Value = SQLServer.GetInteger(dtSites.Rows(IntCounter3), "Site_ID")
+                        NewSiteItem.Text = SQLServer.GetString(dtSites.Rows(IntCounter3), "Site_Name")
+                        NewSiteItem.Selected = (SQLServer.GetInteger(dt.Rows(0), "Site_ID") = NewSiteItem.Value)
                         ddSites.Items.Add(NewSiteItem)
                     Next
 
@@ -174,13 +174,13 @@ Public Class Tanks
                 ddClients.Items.Add(NewClientItem)
             Next
 
-            txtTank_Reference.Text = SQLServer.GetString(OleDBTable.Rows(0), "Tank_Reference")
-            txtTank_Name.Text = SQLServer.GetString(OleDBTable.Rows(0), "Tank_Name")
-            txtTank_Notes.Text = SQLServer.GetString(OleDBTable.Rows(0), "Tank_Notes")
-            lblTank_CreatedDate.Text = SQLServer.GetString(OleDBTable.Rows(0), "Tank_CreatedDate")
-            lblTank_CreatedBy.Text = GetUserDisplayName(SQLServer.GetInteger(OleDBTable.Rows(0), "Tank_CreatedBy"))
-            lblTank_ModifiedDate.Text = SQLServer.GetString(OleDBTable.Rows(0), "Tank_ModifiedDate")
-            lblTank_ModifiedBy.Text = GetUserDisplayName(SQLServer.GetInteger(OleDBTable.Rows(0), "Tank_ModifiedBy"))
+            txtTank_Reference.Text = SQLServer.GetString(dt.Rows(0), "Tank_Reference")
+            txtTank_Name.Text = SQLServer.GetString(dt.Rows(0), "Tank_Name")
+            txtTank_Notes.Text = SQLServer.GetString(dt.Rows(0), "Tank_Notes")
+            lblTank_CreatedDate.Text = SQLServer.GetString(dt.Rows(0), "Tank_CreatedDate")
+            lblTank_CreatedBy.Text = GetUserDisplayName(SQLServer.GetInteger(dt.Rows(0), "Tank_CreatedBy"))
+            lblTank_ModifiedDate.Text = SQLServer.GetString(dt.Rows(0), "Tank_ModifiedDate")
+            lblTank_ModifiedBy.Text = GetUserDisplayName(SQLServer.GetInteger(dt.Rows(0), "Tank_ModifiedBy"))
 
             lblHeader.Text = "Edit"
             bttnCompanyTankAction.Text = "Update"
@@ -210,15 +210,15 @@ Public Class Tanks
         'Show details
         ddClients.Items.Clear()
 
-        Dim OleDBTableClients As New DataTable
-        OleDBTableClients = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Client_ID, Client_Name FROM Clients WHERE Deleted=0 ORDER BY Client_Name ASC")
+        Dim dtClients As New DataTable
+        dtClients = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Client_ID, Client_Name FROM Clients WHERE Deleted=0 ORDER BY Client_Name ASC")
 
         Dim IntCounter As Integer
 
-        For IntCounter = 0 To OleDBTableClients.Rows.Count - 1
+        For IntCounter = 0 To dtClients.Rows.Count - 1
             Dim NewClientItem As New ListItem
-            NewClientItem.Value = SQLServer.GetInteger(OleDBTableClients.Rows(IntCounter), "Client_ID")
-            NewClientItem.Text = SQLServer.GetString(OleDBTableClients.Rows(IntCounter), "Client_Name")
+            NewClientItem.Value = SQLServer.GetInteger(dtClients.Rows(IntCounter), "Client_ID")
+            NewClientItem.Text = SQLServer.GetString(dtClients.Rows(IntCounter), "Client_Name")
             If Not Session("Client_ID") = 0 Then
                 If Session("Client_ID") = NewClientItem.Value Then
                     NewClientItem.Selected = True
@@ -229,18 +229,18 @@ Public Class Tanks
             If IntCounter = 0 Then
 
                 ddSites.Items.Clear()
-                Dim OleDBTableSites As New DataTable
+                Dim dtSites As New DataTable
 
                 If Not Session("Client_ID") = 0 Then
-                    OleDBTableSites = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & Session("Client_ID") & " ")
+                    dtSites = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & Session("Client_ID") & " ")
                 Else
-                    OleDBTableSites = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & NewClientItem.Value & " ")
+                    dtSites = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & NewClientItem.Value & " ")
                 End If
 
-                For IntCounter3 = 0 To OleDBTableSites.Rows.Count - 1
+                For IntCounter3 = 0 To dtSites.Rows.Count - 1
                     Dim NewSiteItem As New ListItem
-                    NewSiteItem.Value = SQLServer.GetInteger(OleDBTableSites.Rows(IntCounter3), "Site_ID")
-                    NewSiteItem.Text = SQLServer.GetString(OleDBTableSites.Rows(IntCounter3), "Site_Name")
+                    NewSiteItem.Value = SQLServer.GetInteger(dtSites.Rows(IntCounter3), "Site_ID")
+                    NewSiteItem.Text = SQLServer.GetString(dtSites.Rows(IntCounter3), "Site_Name")
                     ddSites.Items.Add(NewSiteItem)
                 Next
             End If
@@ -277,22 +277,22 @@ Public Class Tanks
 
         If bttnCompanyTankAction.Text = "Update" Then
             'UPDATE
-            Dim OleDBTable As New DataTable
-            OleDBTable = SQLServer.ExecuteDataTable(GetDBSettings(), "UPDATE Tanks SET Tank_Reference='" & TankReference & "',Tank_Name='" & TankName & "',Client_ID=" & CInt(ddClients.SelectedItem.Value) & ",Site_ID=" & SiteID & ",Tank_ModifiedDate='" & Date.Now.ToString(System.Configuration.ConfigurationManager.AppSettings("DateTimeFormat")) & "',Tank_ModifiedBy=" & Session("User_ID") & ",Tank_Notes='" & TankNotes & "' WHERE Tank_ID=" & Session("Tank") & "")
+            Dim dt As New DataTable
+            dt = SQLServer.ExecuteDataTable(GetDBSettings(), "UPDATE Tanks SET Tank_Reference='" & TankReference & "',Tank_Name='" & TankName & "',Client_ID=" & CInt(ddClients.SelectedItem.Value) & ",Site_ID=" & SiteID & ",Tank_ModifiedDate='" & Date.Now.ToString(System.Configuration.ConfigurationManager.AppSettings("DateTimeFormat")) & "',Tank_ModifiedBy=" & Session("User_ID") & ",Tank_Notes='" & TankNotes & "' WHERE Tank_ID=" & Session("Tank") & "")
         Else
             'INSERT
-            Dim OleDBTable As New DataTable
-            OleDBTable = SQLServer.ExecuteDataTable(GetDBSettings(), "INSERT INTO Tanks(Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_CreatedDate,Tank_CreatedBy,Tank_ModifiedDate,Tank_ModifiedBy,Tank_Notes,Deleted) VALUES('" & TankReference & "','" & TankName & "'," & CInt(ddClients.SelectedItem.Value) & "," & SiteID & ",'" & Date.Now.ToString(System.Configuration.ConfigurationManager.AppSettings("DateTimeFormat")) & "'," & Session("User_ID") & ",'" & Date.Now.ToString(System.Configuration.ConfigurationManager.AppSettings("DateTimeFormat")) & "'," & Session("User_ID") & ",'" & TankNotes & "',0) ")
+            Dim dt As New DataTable
+            dt = SQLServer.ExecuteDataTable(GetDBSettings(), "INSERT INTO Tanks(Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_CreatedDate,Tank_CreatedBy,Tank_ModifiedDate,Tank_ModifiedBy,Tank_Notes,Deleted) VALUES('" & TankReference & "','" & TankName & "'," & CInt(ddClients.SelectedItem.Value) & "," & SiteID & ",'" & Date.Now.ToString(System.Configuration.ConfigurationManager.AppSettings("DateTimeFormat")) & "'," & Session("User_ID") & ",'" & Date.Now.ToString(System.Configuration.ConfigurationManager.AppSettings("DateTimeFormat")) & "'," & Session("User_ID") & ",'" & TankNotes & "',0) ")
         End If
 
         'Re-load data grid
-        Dim OleDBTableTanks As New DataTable
+        Dim dtTanks As New DataTable
         If ddClient.SelectedItem.Value = 0 Then
-            OleDBTableTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) ")
+            dtTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) ")
         Else
-            OleDBTableTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CInt(ddClient.SelectedItem.Value) & " ")
+            dtTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CInt(ddClient.SelectedItem.Value) & " ")
         End If
-        GridViewTanks.DataSource = OleDBTableTanks
+        GridViewTanks.DataSource = dtTanks
         GridViewTanks.DataBind()
 
     End Sub
@@ -334,44 +334,44 @@ Public Class Tanks
     End Sub
     Protected Sub bttnCompanyTankDelete_Click(sender As Object, e As EventArgs) Handles bttnCompanyTankDelete.Click
 
-        Dim OleDBTable As New DataTable
-        OleDBTable = SQLServer.ExecuteDataTable(GetDBSettings(), "UPDATE Tanks SET Deleted=1 WHERE Tank_ID=" & Session("Tank") & "")
+        Dim dt As New DataTable
+        dt = SQLServer.ExecuteDataTable(GetDBSettings(), "UPDATE Tanks SET Deleted=1 WHERE Tank_ID=" & Session("Tank") & "")
 
         'Re-load data grid
-        Dim OleDBTableTanks As New DataTable
+        Dim dtTanks As New DataTable
         If ddClient.SelectedItem.Value = 0 Then
-            OleDBTableTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) ")
+            dtTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) ")
         Else
-            OleDBTableTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CInt(ddClient.SelectedItem.Value) & " ")
+            dtTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CInt(ddClient.SelectedItem.Value) & " ")
         End If
-        GridViewTanks.DataSource = OleDBTableTanks
+        GridViewTanks.DataSource = dtTanks
         GridViewTanks.DataBind()
 
     End Sub
 
     Protected Sub bttnTanksSearch_Click(sender As Object, e As ImageClickEventArgs) Handles bttnTanksSearch.Click
 
-        Dim OleDBTableTanks As New DataTable
+        Dim dtTanks As New DataTable
         If ddClient.SelectedItem.Value = 0 Then
-            OleDBTableTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) ")
+            dtTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) ")
         Else
-            OleDBTableTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CInt(ddClient.SelectedItem.Value) & " ")
+            dtTanks = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Tank_ID,Tank_Reference,Tank_Name,Client_ID,Site_ID,Tank_Notes FROM Tanks WHERE Deleted=0 AND (Tank_Name like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Notes like '%" & Replace(txtSearch.Text, "'", "`") & "%' OR Tank_Reference like '%" & Replace(txtSearch.Text, "'", "`") & "%' ) AND Client_ID=" & CInt(ddClient.SelectedItem.Value) & " ")
         End If
-        GridViewTanks.DataSource = OleDBTableTanks
+        GridViewTanks.DataSource = dtTanks
         GridViewTanks.DataBind()
 
     End Sub
 
     Protected Sub bttnTanksExport_Click(sender As Object, e As ImageClickEventArgs) Handles bttnTanksExport.Click
 
-        Dim OleDBTable2 As New DataTable
-        OleDBTable2 = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Tanks WHERE Tank_ID=0 ")
+        Dim dtExcelTable As New DataTable
+        dtExcelTable = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT * FROM Tanks WHERE Tank_ID=0 ")
 
-        OleDBTable2.Columns("Client_ID").DataType = System.Type.GetType("System.String")
-        OleDBTable2.Columns("Site_ID").DataType = System.Type.GetType("System.String")
-        OleDBTable2.Columns("Tank_CreatedBy").DataType = System.Type.GetType("System.String")
-        OleDBTable2.Columns("Tank_ModifiedBy").DataType = System.Type.GetType("System.String")
-        OleDBTable2.Columns("Deleted").DataType = System.Type.GetType("System.String")
+        dtExcelTable.Columns("Client_ID").DataType = System.Type.GetType("System.String")
+        dtExcelTable.Columns("Site_ID").DataType = System.Type.GetType("System.String")
+        dtExcelTable.Columns("Tank_CreatedBy").DataType = System.Type.GetType("System.String")
+        dtExcelTable.Columns("Tank_ModifiedBy").DataType = System.Type.GetType("System.String")
+        dtExcelTable.Columns("Deleted").DataType = System.Type.GetType("System.String")
 
         Dim Dt As New DataTable
 
@@ -382,10 +382,10 @@ Public Class Tanks
         End If
 
         For Each dr As DataRow In Dt.Rows
-            OleDBTable2.ImportRow(dr)
+            dtExcelTable.ImportRow(dr)
         Next
 
-        For Each dr2 As DataRow In OleDBTable2.Rows
+        For Each dr2 As DataRow In dtExcelTable.Rows
 
             dr2("Client_ID") = GetClientName(CInt(dr2("Client_ID")))
             dr2("Site_ID") = GetSiteName(CInt(dr2("Site_ID")))
@@ -395,18 +395,18 @@ Public Class Tanks
 
         Next
 
-        OleDBTable2.Columns.Item(0).ColumnName = "System Reference"
-        OleDBTable2.Columns.Item(1).ColumnName = "Reference"
-        OleDBTable2.Columns.Item(2).ColumnName = "Name"
-        OleDBTable2.Columns.Item(3).ColumnName = "Client"
-        OleDBTable2.Columns.Item(4).ColumnName = "Site"
-        OleDBTable2.Columns.Item(5).ColumnName = "GPS Coordinates"
-        OleDBTable2.Columns.Item(6).ColumnName = "Created Date"
-        OleDBTable2.Columns.Item(7).ColumnName = "Created By"
-        OleDBTable2.Columns.Item(8).ColumnName = "Modified Date"
-        OleDBTable2.Columns.Item(9).ColumnName = "Modified By"
-        OleDBTable2.Columns.Item(10).ColumnName = "Notes"
-        OleDBTable2.Columns.Item(11).ColumnName = "Deleted"
+        dtExcelTable.Columns.Item(0).ColumnName = "System Reference"
+        dtExcelTable.Columns.Item(1).ColumnName = "Reference"
+        dtExcelTable.Columns.Item(2).ColumnName = "Name"
+        dtExcelTable.Columns.Item(3).ColumnName = "Client"
+        dtExcelTable.Columns.Item(4).ColumnName = "Site"
+        dtExcelTable.Columns.Item(5).ColumnName = "GPS Coordinates"
+        dtExcelTable.Columns.Item(6).ColumnName = "Created Date"
+        dtExcelTable.Columns.Item(7).ColumnName = "Created By"
+        dtExcelTable.Columns.Item(8).ColumnName = "Modified Date"
+        dtExcelTable.Columns.Item(9).ColumnName = "Modified By"
+        dtExcelTable.Columns.Item(10).ColumnName = "Notes"
+        dtExcelTable.Columns.Item(11).ColumnName = "Deleted"
 
         Response.Clear()
         Response.AddHeader("content-disposition", "attachment;filename=Tanks.xls")
@@ -415,8 +415,7 @@ Public Class Tanks
         Response.ContentType = "application/vnd.ms-excel"
         Dim stringWrite As New StringWriter()
         Dim htmlWrite As New HtmlTextWriter(stringWrite)
-        Dim dt2 As New DataTable()
-        DataGrid1.DataSource = OleDBTable2
+        DataGrid1.DataSource = dtExcelTable
         DataGrid1.DataBind()
         DataGrid1.RenderControl(htmlWrite)
         Response.Write(stringWrite.ToString())
@@ -428,13 +427,13 @@ Public Class Tanks
 
         ddSites.Items.Clear()
         Dim IntCounter As Integer
-        Dim OleDBTableSites As New DataTable
-        OleDBTableSites = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & CInt(ddClients.SelectedItem.Value) & " ")
+        Dim dtSites As New DataTable
+        dtSites = SQLServer.ExecuteDataTable(GetDBSettings(), "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & CInt(ddClients.SelectedItem.Value) & " ")
 
-        For IntCounter = 0 To OleDBTableSites.Rows.Count - 1
+        For IntCounter = 0 To dtSites.Rows.Count - 1
             Dim NewSiteItem As New ListItem
-            NewSiteItem.Value = SQLServer.GetInteger(OleDBTableSites.Rows(IntCounter), "Site_ID")
-            NewSiteItem.Text = SQLServer.GetString(OleDBTableSites.Rows(IntCounter), "Site_Name")
+            NewSiteItem.Value = SQLServer.GetInteger(dtSites.Rows(IntCounter), "Site_ID")
+            NewSiteItem.Text = SQLServer.GetString(dtSites.Rows(IntCounter), "Site_Name")
             ddSites.Items.Add(NewSiteItem)
         Next
 

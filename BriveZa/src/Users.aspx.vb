@@ -85,27 +85,27 @@ Partial Class Users
 
                 ddSecurityLevels.Items.Clear()
 
-                Dim liADM As New ListItem
-                liADM.Value = 0
-                liADM.Text = "Site Manager"
+                Dim liSiteManager As New ListItem
+                liSiteManager.Value = 0
+                liSiteManager.Text = "Site Manager"
 
-                ddSecurityLevels.Items.Add(liADM)
+                ddSecurityLevels.Items.Add(liSiteManager)
 
-                Dim liCLNT As New ListItem
-                liCLNT.Value = 1
-                liCLNT.Text = "Client Manager"
+                Dim liClientManager As New ListItem
+                liClientManager.Value = 1
+                liClientManager.Text = "Client Manager"
 
-                ddSecurityLevels.Items.Add(liCLNT)
+                ddSecurityLevels.Items.Add(liClientManager)
 
-                Dim liGBL As New ListItem
-                liGBL.Value = 2
-                liGBL.Text = "Administrator"
+                Dim liAdministrator As New ListItem
+                liAdministrator.Value = 2
+                liAdministrator.Text = "Administrator"
 
                 If Session("Client_ID") > 0 Then
-                    liGBL.Enabled = False
+                    liAdministrator.Enabled = False
                 End If
 
-                ddSecurityLevels.Items.Add(liGBL)
+                ddSecurityLevels.Items.Add(liAdministrator)
 
                 ddClients.Items.Clear()
 
@@ -147,47 +147,47 @@ Partial Class Users
     End Sub
 
     Protected Sub ViewCompanyUserDetails(sender As Object, e As System.EventArgs)
-        Dim btnID As String = DirectCast(sender, LinkButton).CommandArgument.ToString()
+        Dim userId As String = DirectCast(sender, LinkButton).CommandArgument.ToString()
 
         Dim dt As New DataTable
-        dt = Datalayer.SQLServer.ExecuteDataTable(BriveZa.ModMain.GetDBSettings, "SELECT * FROM Users WHERE User_ID=" & CInt(btnID) & "")
+        dt = Datalayer.SQLServer.ExecuteDataTable(BriveZa.ModMain.GetDBSettings, "SELECT * FROM Users WHERE User_ID=" & CInt(userId) & "")
 
         If dt.Rows.Count > 0 Then
-            Session("User") = CInt(btnID)
+            Session("User") = CInt(userId)
 
             ddSecurityLevels.Items.Clear()
 
-            Dim liADM As New ListItem
-            liADM.Value = 0
-            liADM.Text = "Site Manager"
+            Dim liSiteManager As New ListItem
+            liSiteManager.Value = 0
+            liSiteManager.Text = "Site Manager"
 
             If Datalayer.SQLServer.GetInteger(dt.Rows(0), "User_SecurityLevel") = 0 Then
-                liADM.Selected = True
+                liSiteManager.Selected = True
             End If
 
-            ddSecurityLevels.Items.Add(liADM)
+            ddSecurityLevels.Items.Add(liSiteManager)
 
-            Dim liCLNT As New ListItem
-            liCLNT.Value = 1
+            Dim liClientManager As New ListItem
+            liClientManager.Value = 1
             If Datalayer.SQLServer.GetInteger(dt.Rows(0), "User_SecurityLevel") = 1 Then
-                liCLNT.Selected = True
+                liClientManager.Selected = True
             End If
-            liCLNT.Text = "Client Manager"
+            liClientManager.Text = "Client Manager"
 
-            ddSecurityLevels.Items.Add(liCLNT)
+            ddSecurityLevels.Items.Add(liClientManager)
 
-            Dim liGBL As New ListItem
+            Dim liAdministrator As New ListItem
             If Datalayer.SQLServer.GetInteger(dt.Rows(0), "User_SecurityLevel") = 2 Then
-                liGBL.Selected = True
+                liAdministrator.Selected = True
             End If
 
             If Session("Client_ID") > 0 Then
-                liGBL.Enabled = False
+                liAdministrator.Enabled = False
             End If
-            liGBL.Value = 2
-            liGBL.Text = "Administrator"
+            liAdministrator.Value = 2
+            liAdministrator.Text = "Administrator"
 
-            ddSecurityLevels.Items.Add(liGBL)
+            ddSecurityLevels.Items.Add(liAdministrator)
 
             ddClients.Items.Clear()
 
@@ -256,27 +256,27 @@ Partial Class Users
 
         ddSecurityLevels.Items.Clear()
 
-        Dim liADM As New ListItem
-        liADM.Value = 0
-        liADM.Text = "Site Manager"
+        Dim liSiteManager As New ListItem
+        liSiteManager.Value = 0
+        liSiteManager.Text = "Site Manager"
 
-        ddSecurityLevels.Items.Add(liADM)
+        ddSecurityLevels.Items.Add(liSiteManager)
 
-        Dim liCLNT As New ListItem
-        liCLNT.Value = 1
-        liCLNT.Text = "Client Manager"
+        Dim liClientManager As New ListItem
+        liClientManager.Value = 1
+        liClientManager.Text = "Client Manager"
 
-        ddSecurityLevels.Items.Add(liCLNT)
+        ddSecurityLevels.Items.Add(liClientManager)
 
-        Dim liGBL As New ListItem
-        liGBL.Value = 2
-        liGBL.Text = "Administrator"
+        Dim liAdministrator As New ListItem
+        liAdministrator.Value = 2
+        liAdministrator.Text = "Administrator"
 
         If Session("Client_ID") > 0 Then
-            liGBL.Enabled = False
+            liAdministrator.Enabled = False
         End If
 
-        ddSecurityLevels.Items.Add(liGBL)
+        ddSecurityLevels.Items.Add(liAdministrator)
 
         ddClients.Items.Clear()
 
@@ -376,7 +376,7 @@ Partial Class Users
         End If
 
         If e.Row.RowIndex > -1 Then
-            Dim iNumber As Integer = CInt(e.Row.Cells(1).Text)
+            Dim userId As Integer = CInt(e.Row.Cells(1).Text)
             e.Row.Cells(2).Text = BriveZa.ModMain.GetClientName(CInt(e.Row.Cells(2).Text))
             e.Row.Cells(3).Text = BriveZa.ModMain.GetSecurityLevel(CInt(e.Row.Cells(3).Text))
 
@@ -481,7 +481,6 @@ Partial Class Users
         Dim stringWrite As System.IO.StringWriter = New System.IO.StringWriter()
         Dim htmlWrite As System.Web.UI.HtmlTextWriter = New HtmlTextWriter(stringWrite)
 
-        Dim dgGrid As New DataTable
 
         DataGrid1.DataSource = Schema
         DataGrid1.DataBind()
