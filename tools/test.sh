@@ -5,5 +5,6 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 trap 'bash tools/stop.sh' EXIT
 bash tools/start.sh
-# Windows Forms (Dropdown.FillCombo's ComboBox) needs a display under Mono.
-xvfb-run -a dotnet test BriveZa.sln --no-build
+# Windows Forms (Dropdown.FillCombo's ComboBox) needs a display under Mono. The test projects run
+# one after another (-m:1): with both busy, Mono now and then fails to open the display.
+xvfb-run -a dotnet test BriveZa.sln --no-build -m:1
