@@ -142,7 +142,6 @@ namespace Datalayer
 		/// </summary>
 		public static void SetDropDownOnID(ref System.Web.UI.WebControls.DropDownList DropDown,string Value,bool AddValue)
 		{
-			bool addFlag= true;
 			bool found = false;
 
 			// Loop through Dropdown until the value is found then set Index (we cant use SelectedValue
@@ -160,7 +159,7 @@ namespace Datalayer
 			}
 			// Now if AddValue is set to true then if the Value wasnt found in the DropDown then we need to
 			// another one and set it to the Selected Index
-			if (AddValue == addFlag  && !found)
+			if (AddValue == true  && !found)
 			{
 				DropDown.Items.Add(Value);
 				DropDown.SelectedIndex = DropDown.Items.Count-1;

@@ -1,5 +1,5 @@
 //-----------------------------------------------------
-// Module: OLEDB.cs
+// Module: SQLServer.cs
 // Created Date: 30/05/2003
 //  
 //  Following Functions are used to Query an OLEDB Database
@@ -19,7 +19,7 @@ using System.Data.Common;
 namespace Datalayer
 {
 	/// <summary>
-	/// SQL Server helpers built on SqlClient despite the class name. Overloads that take an
+	/// SQL Server helpers built on SqlClient. Overloads that take an
 	/// SQLLogin open their own connection and close it in finally. Overloads that take an
 	/// SqlConnection leave the connection state to the caller.
 	/// </summary>
@@ -63,7 +63,7 @@ namespace Datalayer
 		 /// </summary>
 		 public static string GetConnectionString(SQLLogin SQLLogin)
 			{
-				string strUserName, strPassWord, strServer, strDatabase, strConn, ConnString;
+				string strUserName, strPassWord, strServer, strDatabase, ConnString;
 				try 
 				{
 					
@@ -73,9 +73,7 @@ namespace Datalayer
 					strDatabase = SQLLogin.Database;
 
 					// Connect User with service account to sql database
-					strConn = "Server=" + strServer + ";Database=" + strDatabase  + ";User Id=" + strUserName + ";Password=" + strPassWord + ""  ;
-					
-					ConnString = strConn;
+					ConnString = "Server=" + strServer + ";Database=" + strDatabase  + ";User Id=" + strUserName + ";Password=" + strPassWord + ""  ;
 				}
 				catch (Exception er)
 				{
