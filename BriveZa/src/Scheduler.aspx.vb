@@ -33,15 +33,15 @@ Public Class Scheduler
                 ValveCount = ValveCount + 1
                 Continue While
             End If
-            Dim dtDueDate As Date = Datalayer.SQLServer.GetString(dtValves.Rows(ValveCount), "Valve_DueDate")
+            Dim dueDate As Date = Datalayer.SQLServer.GetString(dtValves.Rows(ValveCount), "Valve_DueDate")
             Dim DaysOverdue As Integer = 0
             Dim StatusCode As Integer = 0
             ' CurrentDate includes the time of day, so a due date earlier today already counts as
             ' overdue.
-            If (dtDueDate < CurrentDate) Then
+            If (dueDate < CurrentDate) Then
                 ' DateDiff from now back to a past due date is negative. The line below makes it
                 ' positive, so a due date 12 whole days before now gives -12 and is stored as 12.
-                DaysOverdue = DateDiff(DateInterval.Day, CurrentDate, dtDueDate)
+                DaysOverdue = DateDiff(DateInterval.Day, CurrentDate, dueDate)
                 If (DaysOverdue < 0) Then DaysOverdue = DaysOverdue * -1 'make absolute
                 StatusCode = 3
                 'tank is overdue
@@ -49,7 +49,7 @@ Public Class Scheduler
                 ' The due date is now or later, so DateDiff is zero or positive here. It is
                 ' negated, so Valve_DaysOverdue holds the days remaining as a negative number. For
                 ' example, a valve due in 10 days stores -10.
-                DaysOverdue = DateDiff(DateInterval.Day, CurrentDate, dtDueDate)
+                DaysOverdue = DateDiff(DateInterval.Day, CurrentDate, dueDate)
                 If (DaysOverdue > 0) Then DaysOverdue = DaysOverdue * -1
                 ' These thresholds apply to the negated value. Fewer than 30 days left (-29 to 0)
                 ' gives status 2. More than 335 days left (below -335) gives status 0. From 30 to

@@ -60,7 +60,7 @@ Public Module ModMain
         If tbl.Rows.Count > 0 Then
             Return Datalayer.SQLServer.GetInteger(tbl.Rows(0), "User_SecurityLevel")
         Else
-            Return "0"
+            Return 0
         End If
     End Function
 
