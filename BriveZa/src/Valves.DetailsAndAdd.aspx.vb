@@ -19,28 +19,28 @@ Partial Public Class Valves
             Dim dtClients As New DataTable
             dtClients = Datalayer.SQLServer.ExecuteDataTable(BriveZa.ModMain.GetDBSettings, "SELECT Client_ID, Client_Name FROM Clients WHERE Deleted=0 ORDER BY Client_Name ASC")
             For c As Integer = 0 To dtClients.Rows.Count - 1
-                Dim ddlClient As New ListItem
-                ddlClient.Value = Datalayer.SQLServer.GetInteger(dtClients.Rows(c), "Client_ID")
-                ddlClient.Text = Datalayer.SQLServer.GetString(dtClients.Rows(c), "Client_Name")
+                Dim clientItem As New ListItem
+                clientItem.Value = Datalayer.SQLServer.GetInteger(dtClients.Rows(c), "Client_ID")
+                clientItem.Text = Datalayer.SQLServer.GetString(dtClients.Rows(c), "Client_Name")
                 ' Sites are queried only for the client that owns this valve, so the site list
                 ' holds just that client's sites.
-                If Datalayer.SQLServer.GetInteger(dt.Rows(0), "Client_ID") = ddlClient.Value Then
-                    ddlClient.Selected = True
+                If Datalayer.SQLServer.GetInteger(dt.Rows(0), "Client_ID") = clientItem.Value Then
+                    clientItem.Selected = True
                     ddSites.Items.Clear()
                     Dim dtSites As New DataTable
-                    dtSites = Datalayer.SQLServer.ExecuteDataTable(BriveZa.ModMain.GetDBSettings, "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & ddlClient.Value & " ")
+                    dtSites = Datalayer.SQLServer.ExecuteDataTable(BriveZa.ModMain.GetDBSettings, "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & clientItem.Value & " ")
                     For s As Integer = 0 To dtSites.Rows.Count - 1
-                        Dim ddlSite As New ListItem
-                        ddlSite.Value = Datalayer.SQLServer.GetInteger(dtSites.Rows(s), "Site_ID")
-                        ddlSite.Text = Datalayer.SQLServer.GetString(dtSites.Rows(s), "Site_Name")
+                        Dim siteItem As New ListItem
+                        siteItem.Value = Datalayer.SQLServer.GetInteger(dtSites.Rows(s), "Site_ID")
+                        siteItem.Text = Datalayer.SQLServer.GetString(dtSites.Rows(s), "Site_Name")
                         ' The valve's own site is preselected among its client's sites.
-                        If Datalayer.SQLServer.GetInteger(dt.Rows(0), "Site_ID") = ddlSite.Value Then
-                            ddlSite.Selected = True
+                        If Datalayer.SQLServer.GetInteger(dt.Rows(0), "Site_ID") = siteItem.Value Then
+                            siteItem.Selected = True
                         End If
-                        ddSites.Items.Add(ddlSite)
+                        ddSites.Items.Add(siteItem)
                     Next
                 End If
-                ddClients.Items.Add(ddlClient)
+                ddClients.Items.Add(clientItem)
             Next
 
             txtValve_Reference.Text = Datalayer.SQLServer.GetString(dt.Rows(0), "Valve_Reference")
@@ -117,17 +117,17 @@ Partial Public Class Valves
         Dim dtClients As New DataTable
         dtClients = Datalayer.SQLServer.ExecuteDataTable(BriveZa.ModMain.GetDBSettings, "SELECT Client_ID, Client_Name FROM Clients WHERE Deleted=0 ORDER BY Client_Name ASC")
         For c As Integer = 0 To dtClients.Rows.Count - 1
-            Dim ddlClient As New ListItem
-            ddlClient.Value = Datalayer.SQLServer.GetInteger(dtClients.Rows(c), "Client_ID")
-            ddlClient.Text = Datalayer.SQLServer.GetString(dtClients.Rows(c), "Client_Name")
+            Dim clientItem As New ListItem
+            clientItem.Value = Datalayer.SQLServer.GetInteger(dtClients.Rows(c), "Client_ID")
+            clientItem.Text = Datalayer.SQLServer.GetString(dtClients.Rows(c), "Client_Name")
             ' A nonzero Session("Client_ID") preselects that client, so a valve added while a
             ' client is in focus defaults to it.
             If Session("Client_ID") <> 0 Then
-                If Session("Client_ID") = ddlClient.Value Then
-                    ddlClient.Selected = True
+                If Session("Client_ID") = clientItem.Value Then
+                    clientItem.Selected = True
                 End If
             End If
-            ddClients.Items.Add(ddlClient)
+            ddClients.Items.Add(clientItem)
             ' Sites are filled once, on the first pass, while the client list is still being
             ' built. With no clients the site list keeps its earlier items.
             If c = 0 Then
@@ -139,14 +139,14 @@ Partial Public Class Valves
                 If Session("Client_ID") <> 0 Then
                     dtSites = Datalayer.SQLServer.ExecuteDataTable(BriveZa.ModMain.GetDBSettings, "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & Session("Client_ID") & " ")
                 Else
-                    dtSites = Datalayer.SQLServer.ExecuteDataTable(BriveZa.ModMain.GetDBSettings, "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & ddlClient.Value & " ")
+                    dtSites = Datalayer.SQLServer.ExecuteDataTable(BriveZa.ModMain.GetDBSettings, "SELECT Site_ID, Site_Name FROM Sites WHERE Deleted=0 AND Client_ID=" & clientItem.Value & " ")
                 End If
                 For s As Integer = 0 To dtSites.Rows.Count - 1
-                    Dim ddlSite As New ListItem
-                    ddlSite.Value = Datalayer.SQLServer.GetInteger(dtSites.Rows(s), "Site_ID")
-                    ddlSite.Text = Datalayer.SQLServer.GetString(dtSites.Rows(s), "Site_Name")
+                    Dim siteItem As New ListItem
+                    siteItem.Value = Datalayer.SQLServer.GetInteger(dtSites.Rows(s), "Site_ID")
+                    siteItem.Text = Datalayer.SQLServer.GetString(dtSites.Rows(s), "Site_Name")
 
-                    ddSites.Items.Add(ddlSite)
+                    ddSites.Items.Add(siteItem)
                 Next
             End If
         Next
