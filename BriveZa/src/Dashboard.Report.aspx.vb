@@ -123,7 +123,8 @@ Partial Public Class Dashboard
                 Response.AddHeader("content-disposition", "attachment; filename=" & Replace(ReportTitle, " ", "").ToUpper & "_" & Date.Now.ToString("yyyyMMddHHmmss") & "." & extension)
                 Response.BinaryWrite(bytes)
                 Response.Flush()
-                Response.End()
+                Response.SuppressContent = True
+                Context.ApplicationInstance.CompleteRequest()
             Catch ex As Exception
                 lblMessage.Text = ex.Message
             End Try
